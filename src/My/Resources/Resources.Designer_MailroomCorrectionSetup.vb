@@ -1,0 +1,95 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace My.Resources
+    
+    '''<summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "15.0.0.0"),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+    Friend Class MailroomCorrectionSetup_lng
+        
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        
+        ''' <summary>
+        ''' Left as Nothing, lookups follow the current thread's CurrentUICulture. Once set through
+        ''' Culture, every thread gets that culture.
+        ''' </summary>
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+        
+        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
+        Friend Sub New()
+            MyBase.New
+        End Sub
+        
+        '''<summary>
+        '''  Returns the cached ResourceManager instance used by this class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                ' Created once on first access and then reused. Without a lock, concurrent first
+                ' calls can each create one before the field is set.
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    ' If this base name stops matching the embedded resource name, every property
+                    ' here throws MissingManifestResourceException on first use.
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.MailroomCorrectionSetup_lng", GetType(MailroomCorrectionSetup_lng).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Overrides the current thread's CurrentUICulture property for all
+        '''  resource lookups using this strongly typed resource class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set
+                resourceCulture = value
+            End Set
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorNoServers() As String
+            Get
+                ' A key found in no resource set of the culture chain makes this property return
+                ' Nothing instead of throwing.
+                Return ResourceManager.GetString("ErrorNoServers", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorUnexpectedModule() As String
+            Get
+                Return ResourceManager.GetString("ErrorUnexpectedModule", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorWrongQueueOrder() As String
+            Get
+                Return ResourceManager.GetString("ErrorWrongQueueOrder", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningNoFieldsForCorrection() As String
+            Get
+                Return ResourceManager.GetString("WarningNoFieldsForCorrection", resourceCulture)
+            End Get
+        End Property
+        
+        ''' <summary>
+        ''' WarningUnexpectedModules and ErrorUnexpectedModule are separate entries with separate
+        ''' texts.
+        ''' </summary>
+        Friend Shared ReadOnly Property WarningUnexpectedModules() As String
+            Get
+                Return ResourceManager.GetString("WarningUnexpectedModules", resourceCulture)
+            End Get
+        End Property
+    End Class
+End Namespace

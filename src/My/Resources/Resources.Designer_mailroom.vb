@@ -1,0 +1,87 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace My.Resources
+    
+    '''<summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "15.0.0.0"),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+    Friend Class MailroomDocReviewSetup_lng
+        
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        
+        ''' <summary>
+        ''' Stays Nothing until Culture is set, so each lookup follows the calling thread's
+        ''' CurrentUICulture.
+        ''' </summary>
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+        
+        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
+        Friend Sub New()
+            MyBase.New
+        End Sub
+        
+        '''<summary>
+        '''  Returns the cached ResourceManager instance used by this class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                ' Created on first access and then reused. There is no lock, so concurrent first
+                ' calls may each build a manager, and the last assignment is the one kept.
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    ' The base name must equal the manifest name of the embedded resources. If it
+                    ' does not, the first GetString call throws MissingManifestResourceException.
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.MailroomDocReviewSetup_lng", GetType(MailroomDocReviewSetup_lng).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Overrides the current thread's CurrentUICulture property for all
+        '''  resource lookups using this strongly typed resource class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set
+                resourceCulture = value
+            End Set
+        End Property
+        
+        ''' <summary>
+        ''' This key also exists in MailroomValidationSetup_lng. Each class reads its own resource
+        ''' file, so the two texts are kept separately.
+        ''' </summary>
+        Friend Shared ReadOnly Property ErrorNoIntegrationModuleDefined() As String
+            Get
+                Return ResourceManager.GetString("ErrorNoIntegrationModuleDefined", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorNoProjectLoaded() As String
+            Get
+                Return ResourceManager.GetString("ErrorNoProjectLoaded", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorNoServerNModuleDefinedAfter() As String
+            Get
+                Return ResourceManager.GetString("ErrorNoServerNModuleDefinedAfter", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningModuleQueue() As String
+            Get
+                Return ResourceManager.GetString("WarningModuleQueue", resourceCulture)
+            End Get
+        End Property
+    End Class
+End Namespace

@@ -1,0 +1,221 @@
+Option Strict Off
+Option Explicit On
+Namespace My.Resources
+    
+    '''<summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+    Friend Class clsMailroomAdm_lng
+        
+        ''' <summary>
+        ''' Created on the first read of ResourceManager and then kept for the life of the process.
+        ''' It is shared by every lookup in this class.
+        ''' </summary>
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        
+        ''' <summary>
+        ''' While this is Nothing, each lookup falls back to the current thread's CurrentUICulture.
+        ''' </summary>
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+        
+        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
+        Friend Sub New()
+            MyBase.New
+        End Sub
+        
+        '''<summary>
+        '''  Returns the cached ResourceManager instance used by this class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                ' No lock is taken. Concurrent first calls may each build a manager, and the last
+                ' assignment is kept. Every such manager reads the same resources, so lookups give
+                ' the same results.
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    ' The base name must match the embedded resource name in this assembly. If
+                    ' they differ, each GetString call below throws
+                    ' MissingManifestResourceException instead of returning text.
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.clsMailroomAdm_lng", GetType(clsMailroomAdm_lng).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Overrides the current thread's CurrentUICulture property for all
+        '''  resource lookups using this strongly typed resource class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set
+                ' This applies to every property in this class. Setting it back to Nothing
+                ' restores the thread culture.
+                resourceCulture = value
+            End Set
+        End Property
+        
+        ''' <summary>
+        ''' Each property passes its own resource key, and that key must match the resx entry
+        ''' exactly. GetString returns Nothing when the key is absent from the requested culture and
+        ''' from every fallback culture.
+        ''' </summary>
+        Friend Shared ReadOnly Property ContentCTSPublishFailed() As String
+            Get
+                Return ResourceManager.GetString("ContentCTSPublishFailed", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErroNoProject() As String
+            Get
+                Return ResourceManager.GetString("ErroNoProject", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property Error2ndSvrMissing() As String
+            Get
+                Return ResourceManager.GetString("Error2ndSvrMissing", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorApplicationVersion() As String
+            Get
+                Return ResourceManager.GetString("ErrorApplicationVersion", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorDuplicateBatchClassGuid() As String
+            Get
+                Return ResourceManager.GetString("ErrorDuplicateBatchClassGuid", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorDuringProjectLoad() As String
+            Get
+                Return ResourceManager.GetString("ErrorDuringProjectLoad", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorFieldType() As String
+            Get
+                Return ResourceManager.GetString("ErrorFieldType", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorInvalidProjectFile() As String
+            Get
+                Return ResourceManager.GetString("ErrorInvalidProjectFile", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorModuleBeforeOtherModule() As String
+            Get
+                Return ResourceManager.GetString("ErrorModuleBeforeOtherModule", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorModuleMissing() As String
+            Get
+                Return ResourceManager.GetString("ErrorModuleMissing", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorOLPathNotAvailable() As String
+            Get
+                Return ResourceManager.GetString("ErrorOLPathNotAvailable", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorOLPathNotWritable() As String
+            Get
+                Return ResourceManager.GetString("ErrorOLPathNotWritable", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorProjectChanged() As String
+            Get
+                Return ResourceManager.GetString("ErrorProjectChanged", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorProjectFileNotExistingForExport() As String
+            Get
+                Return ResourceManager.GetString("ErrorProjectFileNotExistingForExport", resourceCulture)
+            End Get
+        End Property
+        
+        ''' <summary>
+        ''' This is a separate key from ErrorProjectFileNotExistingForExport, so each message can be
+        ''' translated independently.
+        ''' </summary>
+        Friend Shared ReadOnly Property ErrorProjectFileNotExistingForExport_NotSynchronized() As String
+            Get
+                Return ResourceManager.GetString("ErrorProjectFileNotExistingForExport_NotSynchronized", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorProjectNotTrainedForClassificationOnlineLearning() As String
+            Get
+                Return ResourceManager.GetString("ErrorProjectNotTrainedForClassificationOnlineLearning", resourceCulture)
+            End Get
+        End Property
+        
+        ''' <summary>
+        ''' The key is spelled "Synchonization" both here and in the resource lookup. If one
+        ''' spelling is changed without the other, the lookup returns Nothing.
+        ''' </summary>
+        Friend Shared ReadOnly Property MenuExtendedSynchonizationSettings() As String
+            Get
+                Return ResourceManager.GetString("MenuExtendedSynchonizationSettings", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningCorrectionFieldsInProject_NoCorrectionInQueue() As String
+            Get
+                Return ResourceManager.GetString("WarningCorrectionFieldsInProject_NoCorrectionInQueue", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningFieldTypeProperties() As String
+            Get
+                Return ResourceManager.GetString("WarningFieldTypeProperties", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningKBModuleInQueueButOLNotActive() As String
+            Get
+                Return ResourceManager.GetString("WarningKBModuleInQueueButOLNotActive", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningModuleForOnlineLearningNotInQueue() As String
+            Get
+                Return ResourceManager.GetString("WarningModuleForOnlineLearningNotInQueue", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningNoCorrectionFieldsInProject() As String
+            Get
+                Return ResourceManager.GetString("WarningNoCorrectionFieldsInProject", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningNoVerificationFieldsInProject() As String
+            Get
+                Return ResourceManager.GetString("WarningNoVerificationFieldsInProject", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property WarningVerificationFieldsInProject_NoVerificationInQueue() As String
+            Get
+                Return ResourceManager.GetString("WarningVerificationFieldsInProject_NoVerificationInQueue", resourceCulture)
+            End Get
+        End Property
+    End Class
+End Namespace
