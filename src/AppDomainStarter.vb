@@ -7,8 +7,7 @@ Imports Kofax.OEM
 ''' <summary>
 ''' COM-creatable entry point. The host calls CreateSyncObject to get the sync object.
 ''' </summary>
-<ComClass(AppDomainStarter.ClassId, AppDomainStarter.InterfaceId, AppDomainStarter.EventsId),
-    Guid(AppDomainStarter.ClassId)>
+<ComClass(AppDomainStarter.ClassId, AppDomainStarter.InterfaceId, AppDomainStarter.EventsId)>
     Public Class AppDomainStarter
     Implements AxAppDomainStarter
 
@@ -34,13 +33,13 @@ Imports Kofax.OEM
         Dim strFullAssemblyLocalDir As String = System.Reflection.Assembly.GetExecutingAssembly.Location
         ' Folder of this assembly without the trailing backslash, for example
         ' "C:\Apps\SyncTool.dll" gives "C:\Apps".
-        Dim strAssemblyLocalDir As String = strFullAssemblyLocalDir.Substring(0, strFullAssemblyLocalDir.LastIndexOf("\"c))
+        Dim strAssemblyLocalDir As String = System.IO.Path.GetDirectoryName(strFullAssemblyLocalDir)
 
         Dim ACObj As Object
         Try
             ' Failures reach the COM caller as a plain Exception carrying only the original
             ' message.
-            ACObj = New SyncTool.MailroomAdm()
+            ACObj = New SyncTool.MailroomServerSetup()
         Catch ex As System.Exception
             Throw New System.Exception(ex.Message)
         End Try

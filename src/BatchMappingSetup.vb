@@ -40,11 +40,11 @@ Public Class BatchMappingSetup
 
     Public Sub Dispose()
 
-        ' Clear and ReleaseComObject free the COM project. Setting the field to Nothing makes
+        ' Clear frees the project, and ReleaseComObject a COM one. Setting the field to Nothing makes
         ' a second call do nothing.
         If Not _cscProject Is Nothing Then
             _cscProject.Clear()
-            Marshal.ReleaseComObject(_cscProject)
+            If Marshal.IsComObject(_cscProject) Then Marshal.ReleaseComObject(_cscProject)
             _cscProject = Nothing
         End If
     End Sub

@@ -15,7 +15,7 @@ Imports System.Runtime.InteropServices
     Public Sub New()
         Dim buff As String = System.Reflection.Assembly.GetExecutingAssembly().Location
         ' Directory of this assembly: everything before the last backslash of its location.
-        Dim InstallPath As String = buff.Substring(0, buff.LastIndexOf("\"c))
+        Dim InstallPath As String = System.IO.Path.GetDirectoryName(buff)
         Dim oemInfo As New OemInfo()
         Try
             _oemCorrectionSetup = oemInfo.InitCorrectionResources(InstallPath, False)

@@ -20,7 +20,7 @@ Public Class MailroomDocReviewSetup
         ' Cuts the file name off the assembly path. For example, "C:\X\a.dll" becomes "C:\X".
         Dim sAssembly As String = System.Reflection.Assembly.GetExecutingAssembly.Location
         'remove assembly name
-        Dim sAssemblyPath As String = sAssembly.Substring(0, sAssembly.LastIndexOf("\"))
+        Dim sAssemblyPath As String = System.IO.Path.GetDirectoryName(sAssembly)
         Dim oemInfo As New OemInfo
         Try
             _oemDocumentReviewSetup = oemInfo.InitDocumentReviewResources(sAssemblyPath, False)

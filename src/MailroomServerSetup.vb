@@ -39,8 +39,8 @@ Partial Public Class MailroomServerSetup
 
     Public Sub New()
         Dim assemblyLocation As String = System.Reflection.Assembly.GetExecutingAssembly().Location
-        ' Keeps everything before the last backslash, so C:\Bin\Tool.dll gives C:\Bin.
-        Dim assemblyFolder As String = assemblyLocation.Substring(0, assemblyLocation.LastIndexOf("\"c))
+        ' Keeps the folder of the assembly, so C:\Bin\Tool.dll gives C:\Bin.
+        Dim assemblyFolder As String = System.IO.Path.GetDirectoryName(assemblyLocation)
         Dim oemInfo As New Kofax.OEM.OemInfo()
         Try
             OemSyncTool = oemInfo.InitSyncToolResources(assemblyFolder, assemblyFolder)

@@ -28,7 +28,7 @@ Public Class MailroomVerificationSetup
 
         Dim sAssembly As String = System.Reflection.Assembly.GetExecutingAssembly.Location
         'remove assembly name
-        Dim sAssemblyPath As String = sAssembly.Substring(0, sAssembly.LastIndexOf("\"))
+        Dim sAssemblyPath As String = System.IO.Path.GetDirectoryName(sAssembly)
         Dim oemInfo As New OemInfo
         Try
             _oemVerificationSetup = oemInfo.InitVerificationResources(sAssemblyPath, False)

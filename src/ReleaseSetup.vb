@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports AscentCaptureAdminMod
+Imports Kofax.Capture.AdminModule.InteropServices
 Imports AscentRelease
 Imports Kofax.Shared
 Imports Kofax.Capture.Mailroom.Common
@@ -134,7 +134,7 @@ Public Class ReleaseSetup
             Try
                 ' If the setting cannot be read, it is treated as empty, which leaves UTF-7
                 ' off.
-                strCSS = oACApp.ActiveBatchClass.CustomStorageString("TM.UseUTF7")
+                strCSS = MailroomServerSetup.SharedAdminApplication.ActiveBatchClass.CustomStorageString("TM.UseUTF7")
             Catch excError As Exception
                 strCSS = ""
             End Try

@@ -67,6 +67,8 @@ Partial Public Class frmMain2
 		End Select
 	End Sub
 
+	Private Const ProjectFileFilter As String = "Extraction projects (*.fpr)|*.fpr|All files (*.*)|*.*"
+
 	Private Sub InternalLoadProject()
 		Dim loadingDlg As New OpenFileDialog()
 		Dim projectLoaded As Boolean = False

@@ -13,7 +13,6 @@ Imports Kofax.Transformation.Shared
 Partial Public Class frmMain2
     Inherits System.Windows.Forms.Form
 
-    Private ReadOnly _help As Kofax.Transformation.Shared.Help
 
     Private Function GetNextValidFormTypeName(ByVal formTypeName As String) As String
 

@@ -172,15 +172,6 @@ Partial Public Class frmMain2
     End Get
   End Property
 
-  Public Property BatchMappingSetup() As BatchMappingSetup
-    Get
-      Return _batchMappingSetup
-    End Get
-    Set(value As BatchMappingSetup)
-      _batchMappingSetup = value
-    End Set
-  End Property
-
   ''' <summary>
   ''' This fills the folder field grid for the folder level selected in Tree_FC. Column 0 is the
   ''' folder field, column 1 the mapped index field with a new or existing icon, and column 2 the

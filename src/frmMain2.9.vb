@@ -11,7 +11,6 @@ Partial Public Class frmMain2
 
 	' Helps to display the background label with a soft gradient. 
 
-	Private ReadOnly _help As Kofax.Transformation.Shared.Help
 
 	' Switches PostEdit for field tree grid
 

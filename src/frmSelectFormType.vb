@@ -14,7 +14,7 @@ Imports Kofax.Transformation.Shared
 Public Class frmSelectFormType
     Inherits System.Windows.Forms.Form
 
-    Private _help As Help
+    Private _help As Kofax.Transformation.Shared.Help
     Private _dblClicked As Boolean = False
 
     Private Const CONTEXT_ID As Integer = 2
@@ -27,7 +27,7 @@ Public Class frmSelectFormType
     ''' <summary>
     ''' Returns the chosen form type, or "" when cancelled.
     ''' </summary>
-    Public Function Start(ByVal FTs As String, ByVal help As Help) As String
+    Public Function Start(ByVal FTs As String, ByVal help As Kofax.Transformation.Shared.Help) As String
         Dim s, formTypeText As String
 
         _help = help

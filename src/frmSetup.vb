@@ -1,4 +1,4 @@
-Imports AscentCaptureAdminMod
+Imports Kofax.Capture.AdminModule.InteropServices
 Imports AscentRelease
 Imports Kofax.Capture.Mailroom.Common.Global
 Imports Kofax.Capture.BatchDef
@@ -26,13 +26,13 @@ Partial Public Class frmSetup
         AddHandler btnOK.Click, AddressOf btnOK_Click
     End Sub
 
-    Private ReadOnly Property AcApp() As AdminApplication
+    Private ReadOnly Property AcApp() As IAdminApplication
         Get
-            If oACApp Is Nothing Then
-                Microsoft.VisualBasic.MsgBox(String.Format(My.Resources.frmSetup_lng.server_module_not_referenced, m_IOEMSyncTool.ProductName), MsgBoxStyle.Critical, m_sTitle)
+            If MailroomServerSetup.SharedAdminApplication Is Nothing Then
+                Microsoft.VisualBasic.MsgBox(String.Format(My.Resources.frmSetup_lng.server_module_not_referenced, MailroomServerSetup.OemSyncTool.ProductName), MsgBoxStyle.Critical, m_sTitle)
                 Return Nothing
             End If
-            Return oACApp
+            Return MailroomServerSetup.SharedAdminApplication
         End Get
     End Property
 
@@ -117,16 +117,16 @@ Partial Public Class frmSetup
     End Sub
 
     Private Sub frmSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.Text = (CType(m_IOEMSyncTool, Kofax.OEM.IOEM_Base)).ProductName + " Export Connector - " + m_sTitle
+        Me.Text = (CType(MailroomServerSetup.OemSyncTool, Kofax.OEM.IOEM_Base)).ProductName + " Export Connector - " + m_sTitle
         Timer1.Start()
     End Sub
 
     Private Sub InternalShowHelp()
         Kofax.Shared.modHelp.ShowWebHelp(ContextID_TabStatistics, _
                                          "SynchronizationTool", _
-                                        Kofax.Mailroom.Common.modMain.GetWebHelpRegistryPath((CType(m_IOEMSyncTool, Kofax.OEM.IOEM_Base)).RegSection), _
+                                        Kofax.Mailroom.Common.modMain.GetWebHelpRegistryPath((CType(MailroomServerSetup.OemSyncTool, Kofax.OEM.IOEM_Base)).RegSection), _
                                          "HelpRootPath", _
-                                        (CType(m_IOEMSyncTool, Kofax.OEM.IOEM_Base)).MsgBoxTitle)
+                                        (CType(MailroomServerSetup.OemSyncTool, Kofax.OEM.IOEM_Base)).MsgBoxTitle)
     End Sub
 
     Private Sub btnBrowseStatsDBDir_Click(sender As System.Object, e As System.EventArgs) Handles btnBrowseStatsDBDir.Click
@@ -265,5 +265,77 @@ Partial Public Class frmSetup
             End If
         End With
 
+    End Sub
+    ' Keys of the statistics settings in the export connector's custom properties.
+    Private Const PROP_VALUE_SOURCE As String = "Stats.ValueSource"
+    Private Const PROP_INDEX_FIELD As String = "Stats.IndexField"
+    Private Const PROP_DAYS As String = "Stats.Days"
+    Private Const PROP_DB_TYPE As String = "Stats.DatabaseType"
+    Private Const PROP_DB_PATH As String = "Stats.DatabasePath"
+    Private Const PROP_CONNECTION As String = "Stats.ConnectionString"
+    ' Prefix of the settings the former new-samples page kept.
+    Private Const PROP_SAMPLES_PREFIX As String = "NewSamples."
+
+    ''' <summary>
+    ''' Fills the index field list with the project's fields and shows the stored statistics
+    ''' settings. Missing settings keep the designer's defaults.
+    ''' </summary>
+    Private Sub loadCustPropertiesStats()
+        cbIndexField.Items.Clear()
+        For i As Integer = 0 To Project.ClassCount - 1
+            Dim fields As CscFieldDefs = Project.ClassByIndex(i).Fields
+            For j As Integer = 0 To fields.Count - 1
+                If Not cbIndexField.Items.Contains(fields.ItemByIndex(j).Name) Then cbIndexField.Items.Add(fields.ItemByIndex(j).Name)
+            Next
+        Next
+        Dim props As Dictionary(Of String, String) = m_oSetupData.CustomProperties
+        Dim value As String = Nothing
+        If props.TryGetValue(PROP_VALUE_SOURCE, value) Then rbIfValue.Checked = (value = "IndexField")
+        If props.TryGetValue(PROP_INDEX_FIELD, value) Then cbIndexField.SelectedItem = value
+        If props.TryGetValue(PROP_DAYS, value) Then nudDays.Value = Math.Max(nudDays.Minimum, Math.Min(nudDays.Maximum, CDec(Val(value))))
+        If props.TryGetValue(PROP_DB_PATH, value) Then tbDBFile.Text = value
+        If props.TryGetValue(PROP_CONNECTION, value) Then tbSQLConnStr.Text = value
+        If props.TryGetValue(PROP_DB_TYPE, value) Then rbAccess.Checked = (value = "Access")
+        rbSQL.Checked = Not rbAccess.Checked
+        m_bDirty = False
+    End Sub
+
+    ''' <summary>
+    ''' Drops the settings of the former new-samples page, so they are not carried on.
+    ''' </summary>
+    Private Sub removeCustPropertiesSamples()
+        Dim props As Dictionary(Of String, String) = m_oSetupData.CustomProperties
+        For Each key As String In props.Keys.Where(Function(k) k.StartsWith(PROP_SAMPLES_PREFIX)).ToList()
+            props.Remove(key)
+            m_bDirty = True
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Checks the chosen database and stores the settings. A missing path or connection string
+    ''' keeps the form open.
+    ''' </summary>
+    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim message As String = Nothing
+        If rbAccess.Checked AndAlso tbDBFile.Text.Trim() = "" Then
+            message = My.Resources.frmSetup_lng.EmptyPath
+        ElseIf rbAccess.Checked AndAlso Not System.IO.Directory.Exists(tbDBFile.Text) Then
+            message = String.Format(My.Resources.frmSetup_lng.DirectoryDoesNotExist, tbDBFile.Text)
+        ElseIf rbSQL.Checked AndAlso tbSQLConnStr.Text.Trim() = "" Then
+            message = My.Resources.frmSetup_lng.EmptyConnectionString
+        End If
+        If message IsNot Nothing Then
+            Microsoft.VisualBasic.MsgBox(message, MsgBoxStyle.Exclamation, m_sTitle)
+            Me.DialogResult = Windows.Forms.DialogResult.None
+            Exit Sub
+        End If
+        Dim props As Dictionary(Of String, String) = m_oSetupData.CustomProperties
+        props(PROP_VALUE_SOURCE) = If(rbIfValue.Checked, "IndexField", "ClassificationResult")
+        props(PROP_INDEX_FIELD) = If(rbIfValue.Checked, CStr(cbIndexField.SelectedItem), "")
+        props(PROP_DAYS) = CStr(nudDays.Value)
+        props(PROP_DB_TYPE) = If(rbAccess.Checked, "Access", "SQL")
+        props(PROP_DB_PATH) = tbDBFile.Text
+        props(PROP_CONNECTION) = tbSQLConnStr.Text
+        m_bDirty = False
     End Sub
 End Class
