@@ -35,13 +35,8 @@ Namespace Infragistics.Win
         None
     End Enum
 
-    ''' <summary>Font settings of an appearance (a resources target; stored only).</summary>
+    ''' <summary>Font settings of an appearance (only a resources target).</summary>
     Public Class FontData
-        Public Property Name As String
-        Public Property SizeInPoints As Single
-        Public Property Bold As DefaultableBoolean
-        Public Property Italic As DefaultableBoolean
-        Public Property Underline As DefaultableBoolean
     End Class
 
     ''' <summary>Image and alignment of a button or tool.</summary>
@@ -117,8 +112,11 @@ Namespace Infragistics.Win.Misc
 
         Private Sub ApplyAppearance()
             Dim img As Image = If(_appearance Is Nothing, Nothing, TryCast(_appearance.Image, Image))
-            If img IsNot Nothing AndAlso _imageSize.Width > 0 AndAlso _imageSize.Height > 0 AndAlso img.Size <> _imageSize Then
-                img = New Bitmap(img, _imageSize)
+            If img IsNot Nothing AndAlso _imageSize.Width > 0 AndAlso _imageSize.Height > 0 AndAlso
+               (img.Width > _imageSize.Width OrElse img.Height > _imageSize.Height) Then
+                ' ImageSize is the largest size shown: scale down, keeping the aspect ratio.
+                Dim scale = Math.Min(_imageSize.Width / img.Width, _imageSize.Height / img.Height)
+                img = New Bitmap(img, Math.Max(1, CInt(img.Width * scale)), Math.Max(1, CInt(img.Height * scale)))
             End If
             MyBase.Image = img
             If _appearance Is Nothing OrElse img Is Nothing Then Return
@@ -220,7 +218,6 @@ Namespace Infragistics.Win.UltraWinToolTip
         Inherits Component
 
         Private ReadOnly _tip As New ToolTip()
-        Private ReadOnly _infos As New Dictionary(Of Control, UltraToolTipInfo)
 
         Public Sub New(container As IContainer)
             If container IsNot Nothing Then container.Add(Me)
@@ -238,18 +235,11 @@ Namespace Infragistics.Win.UltraWinToolTip
         Public Property ContainingControl As ContainerControl
 
         Public Sub SetUltraToolTip(control As Control, info As UltraToolTipInfo)
-            _infos(control) = info
             If info IsNot Nothing Then
                 AddHandler info.Changed, Sub(s, e) _tip.SetToolTip(control, info.ToolTipText)
             End If
             _tip.SetToolTip(control, If(info Is Nothing, Nothing, info.ToolTipText))
         End Sub
-
-        Public Function GetUltraToolTip(control As Control) As UltraToolTipInfo
-            Dim info As UltraToolTipInfo = Nothing
-            _infos.TryGetValue(control, info)
-            Return info
-        End Function
 
         Protected Overrides Sub Dispose(disposing As Boolean)
             If disposing Then _tip.Dispose()
@@ -372,13 +362,11 @@ Namespace Infragistics.Win.UltraWinTabControl
     Public Class ActiveTabChangedEventArgs
         Inherits EventArgs
 
-        Public Sub New(tab As UltraTab, previousSelectedTab As UltraTab)
+        Public Sub New(tab As UltraTab)
             Me.Tab = tab
-            Me.PreviousSelectedTab = previousSelectedTab
         End Sub
 
         Public ReadOnly Property Tab As UltraTab
-        Public ReadOnly Property PreviousSelectedTab As UltraTab
     End Class
 
     Public Class ActiveTabChangingEventArgs
@@ -454,11 +442,6 @@ Namespace Infragistics.Win.UltraWinTabControl
             End Set
         End Property
 
-        Public ReadOnly Property Index As Integer
-            Get
-                Return If(Owner Is Nothing, -1, Owner.Tabs.IndexOf(Me))
-            End Get
-        End Property
     End Class
 
     Public Class TabsCollection
@@ -489,14 +472,6 @@ Namespace Infragistics.Win.UltraWinTabControl
                 Return _list.Count
             End Get
         End Property
-
-        Public Function IndexOf(tab As UltraTab) As Integer
-            Return _list.IndexOf(tab)
-        End Function
-
-        Public Function Exists(key As String) As Boolean
-            Return _list.Any(Function(t) String.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
 
         Public Sub AddRange(tabs As UltraTab())
             For Each t In tabs
@@ -612,7 +587,6 @@ Namespace Infragistics.Win.UltraWinTabControl
                 End If
                 Return False
             End If
-            Dim previous = _active
             _active = tab
             If tab.TabPage IsNot Nothing AndAlso TabPages.Contains(tab.TabPage) AndAlso MyBase.SelectedTab IsNot tab.TabPage Then
                 _suppress += 1
@@ -622,7 +596,7 @@ Namespace Infragistics.Win.UltraWinTabControl
                     _suppress -= 1
                 End Try
             End If
-            RaiseEvent ActiveTabChanged(Me, New ActiveTabChangedEventArgs(tab, previous))
+            RaiseEvent ActiveTabChanged(Me, New ActiveTabChangedEventArgs(tab))
             Return True
         End Function
 
@@ -649,9 +623,8 @@ Namespace Infragistics.Win.UltraWinTabControl
             If _suppress > 0 OrElse _initializing Then Return
             Dim tab = TabOf(MyBase.SelectedTab)
             If tab Is Nothing OrElse tab Is _active Then Return
-            Dim previous = _active
             _active = tab
-            RaiseEvent ActiveTabChanged(Me, New ActiveTabChangedEventArgs(tab, previous))
+            RaiseEvent ActiveTabChanged(Me, New ActiveTabChangedEventArgs(tab))
         End Sub
     End Class
 
@@ -702,7 +675,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         Private _caption As String = ""
         Private _toolTipText As String = ""
         Private _enabled As Boolean = True
-        Private _visible As Boolean = True
         Private _shortcut As Shortcut = Shortcut.None
         Private ReadOnly _appearancesSmall As New AppearancesSmall()
 
@@ -742,16 +714,6 @@ Namespace Infragistics.Win.UltraWinToolbars
             End Get
             Set(value As Boolean)
                 _enabled = value
-                OnChanged(Me, EventArgs.Empty)
-            End Set
-        End Property
-
-        Public Property Visible As Boolean
-            Get
-                Return _visible
-            End Get
-            Set(value As Boolean)
-                _visible = value
                 OnChanged(Me, EventArgs.Empty)
             End Set
         End Property
@@ -873,17 +835,9 @@ Namespace Infragistics.Win.UltraWinToolbars
             End Get
         End Property
 
-        Public Function Exists(key As String) As Boolean
-            Return Find(key) IsNot Nothing
-        End Function
-
         Friend Function Find(key As String) As ToolBase
             Return _list.FirstOrDefault(Function(t) String.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase))
         End Function
-
-        Public Sub Add(tool As ToolBase)
-            _list.Add(tool)
-        End Sub
 
         Public Sub AddRange(tools As ToolBase())
             _list.AddRange(tools)
@@ -927,8 +881,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         Public Property DockedRow As Integer
         Public Property IsMainMenuBar As Boolean
         Public Property ShowInToolbarList As Boolean = True
-        Public Property Visible As Boolean = True
-
         Public ReadOnly Property NonInheritedTools As ToolsCollection
             Get
                 Return _tools
@@ -946,20 +898,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         Implements IEnumerable(Of UltraToolbar)
 
         Private ReadOnly _list As New List(Of UltraToolbar)
-
-        Default Public ReadOnly Property Item(index As Integer) As UltraToolbar
-            Get
-                Return _list(index)
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(key As String) As UltraToolbar
-            Get
-                Dim t = _list.FirstOrDefault(Function(x) String.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase))
-                If t Is Nothing Then Throw New KeyNotFoundException("No toolbar with key '" & key & "'.")
-                Return t
-            End Get
-        End Property
 
         Public ReadOnly Property Count As Integer
             Get
@@ -1060,9 +998,6 @@ Namespace Infragistics.Win.UltraWinToolbars
 
         Public Event ToolClick As ToolClickEventHandler
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(container As IContainer)
             If container IsNot Nothing Then container.Add(Me)
         End Sub
@@ -1147,7 +1082,6 @@ Namespace Infragistics.Win.UltraWinToolbars
                 End If
                 strip.Name = bar.Key
                 strip.Dock = DockStyle.Top
-                strip.Visible = bar.Visible
                 made.Add(strip)
             Next
             ' Docking starts from the highest child index, so the first strip (the menu bar) is added last.
@@ -1200,7 +1134,6 @@ Namespace Infragistics.Win.UltraWinToolbars
                     item.Text = props.Caption
                     item.ToolTipText = props.ToolTipText
                     item.Enabled = props.Enabled
-                    item.Visible = props.Visible
                     item.Image = props.SmallImage()
                     Dim mi = TryCast(item, ToolStripMenuItem)
                     If mi IsNot Nothing AndAlso pop Is Nothing AndAlso props.Shortcut <> Shortcut.None Then

@@ -248,11 +248,20 @@ Namespace Kofax.Capture.Statistic.Release.Ui
     Public NotInheritable Class ProjectPathHandler
         Public Shared Event GetProjectPathForActiveBatchClass As ProjectPathEventHandler
 
-        ''' <summary>Asks the subscribers for the path; "" when none answers.</summary>
+        ''' <summary>Asks each subscriber for the path; the last one that answers wins, "" when none does.</summary>
         Public Shared Function RequestPath() As String
-            Dim path As String = ""
-            RaiseEvent GetProjectPathForActiveBatchClass(path)
-            Return path
+            Dim result As String = ""
+            If GetProjectPathForActiveBatchClassEvent Is Nothing Then Return result
+            For Each handler As ProjectPathEventHandler In GetProjectPathForActiveBatchClassEvent.GetInvocationList()
+                Try
+                    Dim path As String = ""
+                    handler(path)
+                    result = path
+                Catch ex As Exception
+                    ' a subscriber without an answer
+                End Try
+            Next
+            Return result
         End Function
     End Class
 

@@ -9,20 +9,16 @@ Namespace Kofax.Memphis.TreeGrid
         mpsLeftButton = 1
         mpsButtonLeft = 1
         mpsRight = 2
-        mpsRightButton = 2
-        mpsButtonRight = 2
         mpsMiddle = 4
     End Enum
 
     Public Enum AreaTypeConstants
-        mpsAreaNone = 0
         mpsAreaItemText = 1
         mpsAreaItemTextCell = 2
         mpsTxtCell = 2
     End Enum
 
     Public Enum RowHeaderAppearanceConstants
-        memphisRowHeaderAppearanceNone = 0
         memphisRowHeaderAppearanceTree = 1
     End Enum
 
@@ -32,7 +28,6 @@ Namespace Kofax.Memphis.TreeGrid
     End Enum
 
     Public Enum ItemStyleConstants
-        memphisNormalItemStyle = 0
         memphisCheckDependentsItemStyle = 1
     End Enum
 
@@ -42,7 +37,6 @@ Namespace Kofax.Memphis.TreeGrid
     End Enum
 
     Public Enum ButtonStyleConstants
-        memphisButtonStyleNone = 0
         memphisButtonStyleOutlook = 1
     End Enum
 
@@ -279,7 +273,7 @@ Namespace Kofax.Memphis.TreeGrid
         Public Sub MakeColumnOptimal(col As Integer)
             If col < 0 OrElse col >= _grid.Columns.Count Then Return
             Dim font = _grid.Font
-            Dim width = TextRenderer.MeasureText(ColumnText(col), _grid.ColumnHeadersDefaultCellStyle.Font).Width + 16
+            Dim width = TextRenderer.MeasureText(ColumnText(col), If(_grid.ColumnHeadersDefaultCellStyle.Font, font)).Width + 16
             For i = 0 To _rows.Count - 1
                 width = Math.Max(width, TextStart(i, col) + TextRenderer.MeasureText(CellText(i, col), font).Width + 6)
             Next
@@ -929,6 +923,8 @@ Namespace Kofax.Memphis.TreeGrid
                                                       ed.Focus()
                                                       Dim tb = TryCast(ed, TextBox)
                                                       If tb IsNot Nothing Then tb.SelectAll()
+                                                      Dim cb = TryCast(ed, ComboBox)
+                                                      If cb IsNot Nothing Then cb.DroppedDown = True
                                                   End If
                                               End Sub))
             End If

@@ -2,13 +2,31 @@ Imports System.Runtime.InteropServices
 Imports Kofax.Capture.AdminModule.InteropServices
 
 ''' <summary>The host's side of the calls: plug-ins created by ProgId and sent events.</summary>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Friend Module HostCalls
 
-    ''' <summary>Creates the plug-in class whose ProgId attribute fits, as the COM registry would.</summary>
+    ''' <summary>Creates the plug-in class whose ProgId, or full name where it has none, fits, as the COM registry would.</summary>
     Function CreateByProgId(progId As String) As Object
-        Dim type = GetType(SyncTool.CaptureSetupUserControl).Assembly.GetTypes().Single(
-            Function(t) t.GetCustomAttributes(GetType(ProgIdAttribute), False).Cast(Of ProgIdAttribute)().Any(Function(a) a.Value = progId))
-        Return Activator.CreateInstance(type)
+        Return Activator.CreateInstance(GetType(SyncTool.CaptureSetupUserControl).Assembly.GetTypes().Single(
+            Function(t) If(CType(Attribute.GetCustomAttribute(t, GetType(ProgIdAttribute)), ProgIdAttribute)?.Value, t.FullName) = progId))
+    End Function
+
+    ''' <summary>A new empty folder under the temporary folder.</summary>
+    Function NewFolder() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "synctool-tests", Guid.NewGuid().ToString("N"))).FullName
+    End Function
+
+    ''' <summary>Points the host's server at a fresh folder.</summary>
+    Sub NewServer()
+        Kofax.Capture.Backend.CaptureBackend.Default.CaptureInfo.ServerPath = NewFolder()
+    End Sub
+
+    ''' <summary>A copy of the sample project in a new folder; returns the project file.</summary>
+    Function CopySampleProject() As String
+        Dim file = Path.Combine(NewFolder(), "Sample.fpr")
+        System.IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample.fpr"), file)
+        Return file
     End Function
 
     ''' <summary>An application for the module with one batch class whose queue holds the given modules.</summary>

@@ -1,0 +1,94 @@
+Imports Kofax.Capture.AdminModule.InteropServices
+Imports SyncTool
+
+Public Class ServerSetupTests
+
+    Private Function AttachServerSetup(app As HostApplication) As Object
+        Dim setup = CreateByProgId("SyncTool_NET.MailroomServerSetup")
+        setup.Application = app
+        Return setup
+    End Function
+
+    <Fact>
+    Public Sub S1_AttachAddsTheTwoBatchClassMenus()
+        Dim app = NewApplication("LCI.Mailroom", "Scan", "Extraction Server")
+        AttachServerSetup(app)
+
+        Assert.Equal({"Synchronize Extraction Project...", "Extended Synchronization Settings..."}, app.Menus.Select(Function(m) m.Text))
+        Assert.All(app.Menus, Sub(m) Assert.Equal("BatchClass", m.ParentMenu))
+    End Sub
+
+    <Fact>
+    Public Sub S4_CancelRestartsTheEverySecondCallRuleOfPublishErrors()
+        Dim setup = AttachServerSetup(NewApplication("LCI.Mailroom", "Scan", "Extraction Server"))
+
+        Assert.Empty(Send(setup, 1001))
+        Send(setup, 7)
+        Assert.Empty(Send(setup, 1001))
+        Assert.Contains("No extraction project is synchronized", CStr(Send(setup, 1001)(1)))
+    End Sub
+
+    <Fact>
+    Public Sub S7_ExportCopiesTheProjectFolderAndRefusesWithoutProject()
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
+        Dim setup = AttachServerSetup(app)
+        Dim project = CopySampleProject()
+        Directory.CreateDirectory(Path.Combine(Path.GetDirectoryName(project), "Classifiers"))
+        File.WriteAllText(Path.Combine(Path.GetDirectoryName(project), "Classifiers", "layout.bin"), "x")
+        Dim target = NewFolder()
+        Dim cancel As Integer
+
+        setup.ActionEvent(1017, New ExportEventArgs(app.ActiveBatchClass, target), cancel)
+        Assert.NotEqual(0, cancel)
+
+        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(project)
+        cancel = 0
+        setup.ActionEvent(1017, New ExportEventArgs(app.ActiveBatchClass, target), cancel)
+        Assert.Equal(0, cancel)
+        Assert.True(File.Exists(Path.Combine(target, "Sample.fpr")))
+        Assert.True(File.Exists(Path.Combine(target, "Classifiers", "layout.bin")))
+    End Sub
+
+    <Fact>
+    Public Sub S8_ImportCopiesTheProjectIntoTheServerAndPointsTheBatchClassAtIt()
+        NewServer()
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
+        Dim setup = AttachServerSetup(app)
+        Dim exported = Path.GetDirectoryName(CopySampleProject())
+        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding("/elsewhere/Sample.fpr")
+
+        setup.ActionEvent(1016, New ImportEventArgs(app.ActiveBatchClass, exported), 0)
+
+        Dim imported = Path.Combine(Kofax.Capture.Backend.CaptureBackend.Default.CaptureInfo.ServerPath, "TransformationDB", "ImportedProjects", "Sample_00000001", "Sample.fpr")
+        Assert.True(File.Exists(imported))
+        Assert.Equal(imported, modXML.DoUTF7Decoding(app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp")))
+        Assert.Equal("1", app.ActiveBatchClass.CustomStorageString("TM.ProjectImported"))
+    End Sub
+
+    <Fact>
+    Public Sub S9_ProjectPathCallbackAnswersTheActiveBatchClassProject()
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
+        AttachServerSetup(app)
+        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding("/projects/Ünïcode Sample.fpr")
+
+        Assert.Equal("/projects/Ünïcode Sample.fpr", Kofax.Capture.Statistic.Release.Ui.ProjectPathHandler.RequestPath())
+    End Sub
+
+    <Fact>
+    Public Sub S10_BatchFolderNamesCountUpInTheDatabaseFolder()
+        NewServer()
+        Dim setup As MailroomServerSetup = AttachServerSetup(NewApplication("LCI.Mailroom", "Extraction Server"))
+
+        Assert.Equal("00000001", setup.GetNextUniqueBatchFolderName())
+        Assert.Equal("00000002", setup.GetNextUniqueBatchFolderName())
+    End Sub
+
+    <Fact>
+    Public Sub S11_AppDomainStarterHandsOutTheServerSetup()
+        Dim starter = CreateByProgId("SyncTool.AppDomainStarter")
+
+        Assert.IsType(Of MailroomServerSetup)(starter.CreateSyncObject())
+        Assert.Equal("Extraction Server", m_IOEMSyncTool.ServerModule)
+    End Sub
+
+End Class
