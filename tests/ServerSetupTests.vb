@@ -91,4 +91,28 @@ Public Class ServerSetupTests
         Assert.Equal("Extraction Server", m_IOEMSyncTool.ServerModule)
     End Sub
 
+    <Fact>
+    Public Sub S3_PublishErrorsReportAProjectChangedSinceSynchronization()
+        NewServer()
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
+        Dim setup = AttachServerSetup(app)
+        Dim project = CopySampleProject()
+        Dim loaded As New Kofax.Cascade.Project.CscProject()
+        loaded.Load(project)
+        With app.ActiveBatchClass
+            .CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(project)
+            .CustomStorageString("TM.ProjectLastSaved") = CStr(File.GetLastWriteTimeUtc(project).ToFileTimeUtc())
+            .CustomStorageString("TM.ProjectCheckSum") = CStr(loaded.ProjectCheckSum)
+            .CustomStorageString("TM.GUID") = Guid.NewGuid().ToString()
+        End With
+        Send(setup, 1001)
+        Assert.DoesNotContain(Send(setup, 1001), Function(e) CStr(e).Contains("has changed"))
+        Send(setup, 7)
+
+        File.WriteAllText(project, File.ReadAllText(project).Replace("Sample project", "Changed project"))
+
+        Send(setup, 1001)
+        Assert.Contains(Send(setup, 1001), Function(e) CStr(e).Contains("The project has changed since it was synchronized."))
+    End Sub
+
 End Class
