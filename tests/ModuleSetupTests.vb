@@ -12,4 +12,35 @@ Public Class ModuleSetupTests
         Assert.Equal("[Extraction Validation 2]: The first instance of ""Extraction Validation"" must be in the queue.", errors(1))
     End Sub
 
+    <Fact>
+    Public Sub M2_VerificationNeedsValidationInTheQueue()
+        Dim setup = CreateByProgId("SyncTool_NET.MailroomVerificationSetup")
+        setup.Application = NewApplication("LCI.Verification", "Scan", "Extraction Server", "Extraction Verification")
+
+        Assert.Empty(Send(setup, 1000))
+        Send(setup, 1001)
+        Assert.Equal("The module ""Extraction Validation"" must be in the queue before verification.", Send(setup, 1001)(1))
+    End Sub
+
+    <Fact>
+    Public Sub M3_CorrectionAfterValidationIsAllowedAsWarningButIsAPublishError()
+        Dim setup = CreateByProgId("SyncTool_NET.MailroomCorrectionSetup")
+        setup.Application = NewApplication("LCI.Correction", "Extraction Server", "Extraction Validation", "Extraction Correction")
+
+        Assert.Empty(Send(setup, 1000))
+        Send(setup, 1001)
+        Assert.Equal("Document Extraction: no validation or document review may sit between ""Extraction Server"" and ""Extraction Correction"" in the queue.", Send(setup, 1001)(1))
+    End Sub
+
+    <Fact>
+    Public Sub M4_DocumentReviewNeedsTheServerBeforeIt()
+        Dim setup = CreateByProgId("SyncTool_NET.MailroomDocReviewSetup")
+        setup.Application = NewApplication("LCI.DocReview", "Scan", "Extraction Document Review", "Extraction Server")
+
+        Send(setup, 1001)
+        Send(setup, 7)
+        Assert.Empty(Send(setup, 1001))
+        Assert.Equal("The module ""Extraction Server"" must be in the queue before ""Extraction Document Review"".", Send(setup, 1001)(1))
+    End Sub
+
 End Class

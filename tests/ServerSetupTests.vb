@@ -115,4 +115,16 @@ Public Class ServerSetupTests
         Assert.Contains(Send(setup, 1001), Function(e) CStr(e).Contains("The project has changed since it was synchronized."))
     End Sub
 
+    <Fact>
+    Public Sub S2_PublishWarnsOfFieldsWhoseModulesAreMissing()
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
+        Dim setup = AttachServerSetup(app)
+        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(CopySampleProject())
+
+        Dim warnings = Send(setup, 1000)
+
+        Assert.Equal({"The project has fields to correct, but the module ""Extraction Correction"" is not in the queue. Change the fields in Project Builder or add the module.",
+                      "The project has fields to verify, but the module ""Extraction Verification"" is not in the queue. Change the fields in Project Builder or add the module."}, warnings.Skip(1))
+    End Sub
+
 End Class
