@@ -134,6 +134,19 @@ Namespace Infragistics.Win.Misc
                 TextImageRelation = TextImageRelation.ImageBeforeText
             End If
         End Sub
+
+        ''' <summary>
+        ''' Raises Click before the button's DialogResult closes the form, as the control does on
+        ''' Windows; Mono's Button closes the form first.
+        ''' </summary>
+        Protected Overrides Sub OnClick(e As EventArgs)
+            Dim result = DialogResult
+            DialogResult = DialogResult.None
+            MyBase.OnClick(e)
+            DialogResult = result
+            Dim form = FindForm()
+            If result <> DialogResult.None AndAlso form IsNot Nothing Then form.DialogResult = result
+        End Sub
     End Class
 
     Public Class UltraLabel

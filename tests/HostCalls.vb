@@ -47,4 +47,9 @@ Friend Module HostCalls
         Return DirectCast(argument, Kofax.Collection.KfxCollection).Cast(Of Object)().ToList()
     End Function
 
+    ''' <summary>Sends the event with the argument, as a menu click (15) does.</summary>
+    Sub Send(setup As Object, eventNumber As Integer, argument As Object)
+        setup.ActionEvent(eventNumber, argument, 0)
+    End Sub
+
 End Module

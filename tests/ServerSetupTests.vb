@@ -127,4 +127,21 @@ Public Class ServerSetupTests
                       "The project has fields to verify, but the module ""Extraction Verification"" is not in the queue. Change the fields in Project Builder or add the module."}, warnings.Skip(1))
     End Sub
 
+    <Fact>
+    Public Sub S6_ExtendedSettingsAreStoredInTheBatchClassOnOK()
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
+        Dim setup = AttachServerSetup(app)
+        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(CopySampleProject())
+        app.ActiveBatchClass.CustomStorageString("TM.COPYPROJECT") = "1"
+
+        WhileOpen(Of dlgProperties)(Sub() Send(setup, 15, "Extended Synchronization Settings..."),
+                                    Sub(dialog)
+                                        Assert.True(dialog.chkCopyProject.Checked)
+                                        dialog.chkCopyProject.Checked = False
+                                        dialog.btnOK.PerformClick()
+                                    End Sub)
+
+        Assert.Equal("0", app.ActiveBatchClass.CustomStorageString("TM.COPYPROJECT"))
+    End Sub
+
 End Class
