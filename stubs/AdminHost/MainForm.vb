@@ -46,7 +46,8 @@ Public Class MainForm
         _batchMenu.DropDownItems.Add("&Export...", Nothing, Sub() ExportBatchClass())
         _batchMenu.DropDownItems.Add("&Import...", Nothing, Sub() ImportBatchClass())
         _batchMenu.DropDownItems.Add("Export &connector setup...", Nothing, Sub() SetupExportConnector())
-        _batchMenu.DropDownItems.Add(New ToolStripMenuItem("&Refresh", Nothing, Sub() ShowBatchClass(), Keys.F5))
+        _batchMenu.DropDownItems.Add(New ToolStripMenuItem("&Refresh", Nothing, Sub() ShowBatchClass()) With {.ShortcutKeyDisplayString = "F5"})
+        AddHandler KeyDown, Sub(sender, e) If e.KeyCode = Keys.F5 Then ShowBatchClass()
         ShowBatchClass()
     End Sub
 
