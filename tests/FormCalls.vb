@@ -31,4 +31,14 @@ Friend Module FormCalls
         Assert.True(acted, GetType(T).Name & " did not open")
     End Sub
 
+    ''' <summary>Lets the form's own timers and events run until the condition holds (at most 10 s).</summary>
+    Sub WaitFor(condition As Func(Of Boolean))
+        Dim until = DateTime.Now.AddSeconds(10)
+        While Not condition()
+            If DateTime.Now > until Then Throw New TimeoutException("The form did not get there.")
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
 End Module
