@@ -31,6 +31,42 @@ Friend Module FormCalls
         Assert.True(acted, GetType(T).Name & " did not open")
     End Sub
 
+    ''' <summary>
+    ''' Answers the next message box the program shows with the button of that caption; returns
+    ''' the list that then holds the box's title.
+    ''' </summary>
+    Function AnswerNext(buttonCaption As String) As List(Of String)
+        Dim titles As New List(Of String)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
+                                   If box Is Nothing Then Return
+                                   timer.Dispose()
+                                   titles.Add(box.Text)
+                                   box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = buttonCaption).PerformClick()
+                               End Sub
+        timer.Start()
+        Return titles
+    End Function
+
+    ''' <summary>Clicks a cell of the tree grid's row (rows expanded), as the mouse does.</summary>
+    Sub ClickRow(tree As Control, row As Integer, Optional column As Integer = 0)
+        Dim grid = FindGrid(tree)
+        Dim cell = grid.GetCellDisplayRectangle(column, row, False)
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, cell.Right - 4, cell.Top + cell.Height \ 2, 0)
+        For Each name In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {args})
+        Next
+    End Sub
+
+    Private Function FindGrid(parent As Control) As DataGridView
+        For Each child As Control In parent.Controls
+            Dim grid = If(TryCast(child, DataGridView), FindGrid(child))
+            If grid IsNot Nothing Then Return grid
+        Next
+        Return Nothing
+    End Function
+
     ''' <summary>Lets the form's own timers and events run until the condition holds (at most 10 s).</summary>
     Sub WaitFor(condition As Func(Of Boolean))
         Dim until = DateTime.Now.AddSeconds(10)
