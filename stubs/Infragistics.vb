@@ -294,6 +294,7 @@ Namespace Infragistics.Win.UltraWinStatusBar
 
         Public Sub New()
             AutoSize = False
+            Height = 17
             TextAlign = ContentAlignment.MiddleLeft
         End Sub
 
@@ -353,6 +354,8 @@ Namespace Infragistics.Win.UltraWinStatusBar
             _panels = New PanelsCollection(Me)
             ShowItemToolTips = True
             SizingGrip = False
+            AutoSize = False
+            Height = 22
         End Sub
 
         Public ReadOnly Property Panels As PanelsCollection
