@@ -58,7 +58,6 @@ Namespace Kofax.Cascade.Project
 
     <Flags>
     Public Enum CscLoadOptions
-        cscLoadDefault = 0
         cscDisplayErrors = 1
         CSS_LoadOSPsOnDemand = 2
     End Enum
@@ -298,10 +297,6 @@ Namespace Kofax.Cascade.Project
         Public Function ActivateLicense(licensee As String, licenseKey As String, product As String, options As Integer) As Boolean
             Return False
         End Function
-    End Class
-
-    Public Class CscProjectLicensingClass
-        Inherits CscProjectLicensing
     End Class
 
     Public Class CscClassificationOnlineLearning

@@ -675,24 +675,6 @@ Namespace Kofax.Collection
             _items.Add(item)
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Object) As Object
-            Get
-                If TypeOf index Is String Then
-                    If Not _keys.ContainsKey(CStr(index)) Then Throw New ArgumentException(String.Format("No item with key '{0}'.", index), NameOf(index))
-                    Return _keys(CStr(index))
-                End If
-                Dim i = CInt(index)
-                If i < 1 OrElse i > _items.Count Then Throw New ArgumentOutOfRangeException(NameOf(index), i, String.Format("Valid positions are 1 to {0}.", _items.Count))
-                Return _items(i - 1)
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _items.GetEnumerator()
         End Function
@@ -704,7 +686,6 @@ Namespace AscentRelease
 
     ''' <summary>The export connector's stored setup: named settings.</summary>
     Public Class ReleaseSetupData
-        Public Property Name As String = ""
         Public ReadOnly Property CustomProperties As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     End Class
 
@@ -798,9 +779,6 @@ Namespace Kofax.Capture.BatchDef
             End Set
         End Property
 
-        ''' <summary>The host's major version (2 or more: a current host).</summary>
-        Public Shared Property CaptureVersion As Integer = 11
-
         Public Shared Property ServerPath As String
             Get
                 Return Global.Kofax.Capture.Backend.CaptureBackend.Default.CaptureInfo.ServerPath
@@ -831,15 +809,6 @@ Namespace Kofax.Capture.BatchDef
                 Return If(ServerConfigurationSets.TryGetValue(_serverPath, value), value, "")
             End Get
         End Property
-    End Class
-
-End Namespace
-
-Namespace Kofax.Capture.BatchData
-
-    Public NotInheritable Class ACApplication
-        ''' <summary>The host program's folder.</summary>
-        Public Shared Property ExePath As String = AppDomain.CurrentDomain.BaseDirectory
     End Class
 
 End Namespace

@@ -6,7 +6,6 @@ Namespace Infragistics.Win
 
     Public Enum HAlign
         [Default]
-        Left
         Center
         Right
     End Enum
@@ -14,8 +13,6 @@ Namespace Infragistics.Win
     Public Enum VAlign
         [Default]
         Top
-        Middle
-        Bottom
     End Enum
 
     Public Enum DefaultableBoolean
@@ -26,13 +23,11 @@ Namespace Infragistics.Win
 
     Public Enum UIElementBorderStyle
         [Default]
-        None
         [Single]
     End Enum
 
     Public Enum ToolTipImage
         [Default]
-        None
     End Enum
 
     ''' <summary>Font settings of an appearance (only a resources target).</summary>
@@ -325,12 +320,6 @@ Namespace Infragistics.Win.UltraWinStatusBar
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
         Public Sub Add(panel As UltraStatusPanel)
             _list.Add(panel)
             _bar.Items.Add(panel)
@@ -480,12 +469,6 @@ Namespace Infragistics.Win.UltraWinTabControl
                     If String.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase) Then Return t
                 Next
                 Throw New KeyNotFoundException("No tab with key '" & key & "'.")
-            End Get
-        End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
             End Get
         End Property
 
@@ -831,12 +814,6 @@ Namespace Infragistics.Win.UltraWinToolbars
 
         Private ReadOnly _list As New List(Of ToolBase)
 
-        Default Public ReadOnly Property Item(index As Integer) As ToolBase
-            Get
-                Return _list(index)
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(key As String) As ToolBase
             Get
                 Dim t = Find(key)
@@ -892,7 +869,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         End Sub
 
         Public ReadOnly Property Key As String
-        Public Property Text As String
         Public Property DockedColumn As Integer
         Public Property DockedRow As Integer
         Public Property IsMainMenuBar As Boolean

@@ -52,22 +52,6 @@ Namespace Kofax.Shared
                 Return dlg.ShowError(ex, title, info)
             End Using
         End Function
-
-        Public Shared Function ShowErrorEx(ex As Exception, title As String, info As String, showDetails As Boolean) As DialogResult
-            Return ShowErrorEx(ex, title, If(showDetails, info, ""))
-        End Function
-    End Class
-
-    Public NotInheritable Class FileFunctions
-        ''' <summary>Creates the folder and its missing parents; False when that fails.</summary>
-        Public Shared Function RecursiveCreatePath(path As String) As Boolean
-            Try
-                Directory.CreateDirectory(path)
-                Return True
-            Catch ex As Exception
-                Return False
-            End Try
-        End Function
     End Class
 
     ''' <summary>A sorted list whose missing-key error names the key.</summary>
