@@ -53,7 +53,7 @@ Friend Module FormCalls
     Sub ClickRow(tree As Control, row As Integer, Optional column As Integer = 0)
         Dim grid = FindGrid(tree)
         Dim cell = grid.GetCellDisplayRectangle(column, row, False)
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, cell.Right - 4, cell.Top + cell.Height \ 2, 0)
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, If(column = 0, cell.Right - 4, cell.Left + 4), cell.Top + cell.Height \ 2, 0)
         For Each name In {"OnMouseDown", "OnMouseUp"}
             GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {args})
         Next

@@ -27,6 +27,13 @@ Public Class WizardTests
         wizard.btnCreateDocClass.PerformClick()
     End Sub
 
+    ''' <summary>Clicks the wizard's menu item of that caption, as the user does.</summary>
+    Private Sub ClickTool(wizard As frmMain2, caption As String)
+        Dim items = wizard.Controls.OfType(Of Control)().SelectMany(Function(c) c.Controls.OfType(Of MenuStrip)()).
+            SelectMany(Function(m) m.Items.OfType(Of ToolStripMenuItem)()).SelectMany(Function(m) m.DropDownItems.OfType(Of ToolStripItem)())
+        items.First(Function(i) i.Text.Replace("&", "") = caption).PerformClick()
+    End Sub
+
     <Fact>
     Public Sub S5_W1_TheMenuOpensTheWizardOnTheProjectAndTheBatchClass()
         Dim classes As New List(Of String)
@@ -90,6 +97,53 @@ Public Class WizardTests
         Assert.Equal("Sender", letter.IndexFields("Sender").Name)
         Assert.Equal("Customer", _app.ActiveBatchClass.FolderClasses(1).Name)
         Assert.Equal("Letter", modXML.DoUTF7Decoding(letter.FormTypes(1).CustomStorageString("TM.FT.TMClass")))
+    End Sub
+
+    <Fact>
+    Public Sub W6_W10_AddedDocumentClassCanBeDeletedAgain()
+        Dim counts As New List(Of Integer)
+        OpenWizard(Sub(wizard)
+                       ClickTool(wizard, "Batch Class ...")
+                       counts.Add(wizard.BatchMappingSetup.GetDocClassDataCount())
+                       ClickRow(wizard.Tree_DocClasses, 0)
+                       ClickTool(wizard, "Unassign Document Classes")
+                       counts.Add(wizard.BatchMappingSetup.GetDocClassDataCount())
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.Equal({1, 0}, counts)
+    End Sub
+
+    <Fact>
+    Public Sub W12_PropertiesFromTheWizardWaitForTheSynchronization()
+        Dim copyProject As Boolean
+        OpenWizard(Sub(wizard)
+                       WhileOpen(Of dlgProperties)(Sub() ClickTool(wizard, "Properties"),
+                                                   Sub(dialog)
+                                                       dialog.chkCopyProject.Checked = Not dialog.chkCopyProject.Checked
+                                                       dialog.btnOK.PerformClick()
+                                                   End Sub)
+                       copyProject = wizard.BatchMappingSetup.BatchMapping.CSS_CopyProject
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.False(copyProject)
+        Assert.Throws(Of KeyNotFoundException)(Function() _app.ActiveBatchClass.CustomStorageString("TM.COPYPROJECT"))
+    End Sub
+
+    <Fact>
+    Public Sub W14_AboutShowsTheModule()
+        Dim about As List(Of String) = Nothing
+        OpenWizard(Sub(wizard)
+                       about = AnswerNext("OK")
+                       ClickTool(wizard, "About ...")
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.Equal({"About Synchronization Tool"}, about)
     End Sub
 
 End Class
