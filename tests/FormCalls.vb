@@ -3,7 +3,7 @@ Friend Module FormCalls
 
     ''' <summary>
     ''' Runs start; once a form of type T is shown, runs act on it (act closes it). Fails when
-    ''' no such form opened or act failed.
+    ''' no such form opened or act failed; a failed act closes the form, answering Yes to a question.
     ''' </summary>
     Sub WhileOpen(Of T As Form)(start As Action, act As Action(Of T))
         Dim acted As Boolean = False
@@ -18,6 +18,7 @@ Friend Module FormCalls
                                        act(form)
                                    Catch ex As Exception
                                        failure = ex
+                                       AnswerNext("Yes")
                                        form.Close()
                                    End Try
                                End Sub

@@ -146,4 +146,21 @@ Public Class WizardTests
         Assert.Equal({"About Synchronization Tool"}, about)
     End Sub
 
+    <Fact>
+    Public Sub W4_UnassignFormTypeDropsTheClassMapping()
+        Dim letter As FormTypeData = Nothing
+        Dim shown As String = Nothing
+        OpenWizard(Sub(wizard)
+                       CreateDocumentClassFor(wizard, "Letter")
+                       ClickTool(wizard, "Unassign Form Type")
+                       letter = wizard.BatchMappingSetup.GetDocClassData("Letter").GetFormTypeData("FT_Letter")
+                       shown = wizard.Tree_Classes.CellText(wizard.Tree_Classes.FindStringExact(0, 0, "Letter"), 1)
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.False(letter.ResultMappingExists("Letter"))
+        Assert.Equal("", shown)
+    End Sub
+
 End Class
