@@ -101,9 +101,6 @@ Namespace Kofax.Shared
     End Module
 
     Public Module modHelp
-        ''' <summary>The last help address shown.</summary>
-        Public Property LastHelpAddress As String
-
         ''' <summary>Shows the topic under the help root read from HKCU\registryPath\valueName.</summary>
         Public Sub ShowWebHelp(contextId As Integer, moduleName As String, registryPath As String, valueName As String, title As String)
             Dim root = TryCast(Registry.GetValue("HKEY_CURRENT_USER\" & registryPath, valueName, Nothing), String)
@@ -111,11 +108,11 @@ Namespace Kofax.Shared
                 MessageBox.Show("No help is installed.", title)
                 Return
             End If
-            LastHelpAddress = root.TrimEnd("/"c, "\"c) & "/" & moduleName & "/default.htm#context=" & contextId
+            Dim address = root.TrimEnd("/"c, "\"c) & "/" & moduleName & "/default.htm#context=" & contextId
             Try
-                Process.Start(LastHelpAddress)
+                Process.Start(address)
             Catch ex As Exception
-                MessageBox.Show(LastHelpAddress & vbCrLf & ex.Message, title)
+                MessageBox.Show(address & vbCrLf & ex.Message, title)
             End Try
         End Sub
     End Module
@@ -130,9 +127,6 @@ Namespace Kofax.Transformation.Shared
         Private ReadOnly _defaultRoot As String
         Private ReadOnly _helpPath As Func(Of String)
 
-        ''' <summary>The last address shown, by any instance.</summary>
-        Public Shared Property LastAddress As String
-
         Public Sub New(moduleShortcutName As String, defaultRootHostedHelp As String, helpPath As Func(Of String))
             _module = moduleShortcutName
             _defaultRoot = defaultRootHostedHelp
@@ -142,11 +136,11 @@ Namespace Kofax.Transformation.Shared
         Public Sub Show(contextId As Integer)
             Dim root = _helpPath()
             If String.IsNullOrEmpty(root) Then root = _defaultRoot
-            LastAddress = root.TrimEnd("/"c, "\"c) & "/" & _module & "/default.htm#context=" & contextId
+            Dim address = root.TrimEnd("/"c, "\"c) & "/" & _module & "/default.htm#context=" & contextId
             Try
-                Process.Start(LastAddress)
+                Process.Start(address)
             Catch ex As Exception
-                MessageBox.Show(LastAddress & vbCrLf & ex.Message, _module)
+                MessageBox.Show(address & vbCrLf & ex.Message, _module)
             End Try
         End Sub
     End Class
