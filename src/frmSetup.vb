@@ -326,7 +326,6 @@ Partial Public Class frmSetup
         End If
         If message IsNot Nothing Then
             Microsoft.VisualBasic.MsgBox(message, MsgBoxStyle.Exclamation, m_sTitle)
-            Me.DialogResult = Windows.Forms.DialogResult.None
             Exit Sub
         End If
         Dim props As Dictionary(Of String, String) = m_oSetupData.CustomProperties
@@ -337,5 +336,6 @@ Partial Public Class frmSetup
         props(PROP_DB_PATH) = tbDBFile.Text
         props(PROP_CONNECTION) = tbSQLConnStr.Text
         m_bDirty = False
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 End Class

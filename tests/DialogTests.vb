@@ -3,15 +3,21 @@ Imports SyncTool
 
 Public Class DialogTests
 
-    <Fact>
-    Public Sub R1_ExportConnectorSetupStoresTheStatisticsSettingsAndDropsSampleSettings()
+    ''' <summary>The export connector setup, with the data, of a batch class that points at a copy of the sample project.</summary>
+    Private Function ReleaseSetupOnSynchronizedBatchClass(data As ReleaseSetupData) As Object
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
         CreateByProgId("SyncTool_NET.MailroomServerSetup").Application = app
         app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(CopySampleProject())
-        Dim data As New ReleaseSetupData()
-        data.CustomProperties("NewSamples.Folder") = "/old"
         Dim release = CreateByProgId("SyncTool.ReleaseSetup")
         release.SetupData = data
+        Return release
+    End Function
+
+    <Fact>
+    Public Sub R1_ExportConnectorSetupStoresTheStatisticsSettingsAndDropsSampleSettings()
+        Dim data As New ReleaseSetupData()
+        data.CustomProperties("NewSamples.Folder") = "/old"
+        Dim release = ReleaseSetupOnSynchronizedBatchClass(data)
         Dim folder = NewFolder()
         Dim result As Object = Nothing
 
@@ -32,6 +38,53 @@ Public Class DialogTests
         Assert.Equal(folder, data.CustomProperties("Stats.DatabasePath"))
         Assert.Equal("InvoiceNumber", data.CustomProperties("Stats.IndexField"))
         Assert.False(data.CustomProperties.ContainsKey("NewSamples.Folder"))
+    End Sub
+
+    <Fact>
+    Public Sub R1_AnEmptyFolderIsRefusedAndTheFormStaysOpenForTheCorrection()
+        Dim data As New ReleaseSetupData()
+        Dim release = ReleaseSetupOnSynchronizedBatchClass(data)
+        Dim folder = NewFolder()
+        Dim refusal As List(Of String) = Nothing
+        Dim openAfterRefusal As Boolean
+        Dim result As Object = Nothing
+        Dim correction As New Timer With {.Interval = 50}
+
+        WhileOpen(Of frmSetup)(Sub() result = release.RunUI(),
+                               Sub(form)
+                                   WaitFor(Function() form.cbIndexField.Items.Count > 0)
+                                   form.rbAccess.Checked = True
+                                   form.tbDBFile.Text = ""
+                                   refusal = AnswerNext("OK")
+                                   form.btnOK.PerformClick()
+                                   ' back in the form's loop, a form that stayed open takes the folder
+                                   AddHandler correction.Tick, Sub()
+                                                                   correction.Stop()
+                                                                   openAfterRefusal = form.Visible
+                                                                   form.tbDBFile.Text = folder
+                                                                   form.btnOK.PerformClick()
+                                                               End Sub
+                                   correction.Start()
+                               End Sub)
+        correction.Dispose()
+
+        Assert.Equal("Enter the folder of the statistics database.", refusal(1))
+        Assert.True(openAfterRefusal)
+        Assert.Equal(KfxReturnValue.kfxRetVal_OK, result)
+        Assert.Equal(folder, data.CustomProperties("Stats.DatabasePath"))
+    End Sub
+
+    <Fact>
+    Public Sub R1_WithoutSynchronizedProjectTheSetupSaysSoAndCancels()
+        CreateByProgId("SyncTool_NET.MailroomServerSetup").Application = NewApplication("LCI.Mailroom", "Extraction Server")
+        Dim release = CreateByProgId("SyncTool.ReleaseSetup")
+        release.SetupData = New ReleaseSetupData()
+
+        Dim message = AnswerNext("OK")
+        Dim result = release.RunUI()
+
+        Assert.Equal("The synchronized project cannot be found.", message(1))
+        Assert.Equal(KfxReturnValue.kfxRetVal_CANCEL, result)
     End Sub
 
     <Fact>

@@ -34,7 +34,7 @@ Friend Module FormCalls
 
     ''' <summary>
     ''' Answers the next message box the program shows with the button of that caption; returns
-    ''' the list that then holds the box's title.
+    ''' the list that then holds the box's title and text.
     ''' </summary>
     Function AnswerNext(buttonCaption As String) As List(Of String)
         Dim titles As New List(Of String)
@@ -44,6 +44,7 @@ Friend Module FormCalls
                                    If box Is Nothing Then Return
                                    timer.Dispose()
                                    titles.Add(box.Text)
+                                   titles.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
                                    box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = buttonCaption).PerformClick()
                                End Sub
         timer.Start()

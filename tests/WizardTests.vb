@@ -72,7 +72,7 @@ Public Class WizardTests
                        setup = wizard.BatchMappingSetup
                        Dim question = AnswerNext("Yes")
                        wizard.btnCancel.PerformClick()
-                       WaitFor(Function() question.Count = 1)
+                       WaitFor(Function() question.Count > 0)
                    End Sub)
 
         Assert.Equal(0, setup.GetDocClassDataCount())
@@ -143,7 +143,7 @@ Public Class WizardTests
                        wizard.Close()
                    End Sub)
 
-        Assert.Equal({"About Synchronization Tool"}, about)
+        Assert.Equal("About Synchronization Tool", about(0))
     End Sub
 
     <Fact>

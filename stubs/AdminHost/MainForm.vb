@@ -123,7 +123,9 @@ Public Class MainForm
         setup.OpenScript()
         Dim result = setup.RunUI()
         setup.CloseScript()
-        MessageBox.Show(Me, "Result: " & result.ToString() & vbCrLf & String.Join(vbCrLf, _releaseData.CustomProperties.Select(Function(p) p.Key & " = " & p.Value)), "Export connector setup")
+        ' the statistics UI's part: it asks the server setup for the active batch class's project
+        Dim projectPath = Kofax.Capture.Statistic.Release.Ui.ProjectPathHandler.RequestPath()
+        MessageBox.Show(Me, "Result: " & result.ToString() & vbCrLf & "Project: " & projectPath & vbCrLf & String.Join(vbCrLf, _releaseData.CustomProperties.Select(Function(p) p.Key & " = " & p.Value)), "Export connector setup")
     End Sub
 
     Private Sub ShowBatchClass()
