@@ -710,10 +710,8 @@ Partial Public Class MailroomServerSetup
 
                     BMS.Project.Copy(publishPath)
 
-                    ' Keeps the part after the last backslash, so C:\Proj\Invoice.acp gives
-                    ' Invoice.acp. A path without a backslash makes InStrRev return 0, and the
-                    ' whole string is kept.
-                    Dim sProjectName As String = Mid(sProjectFileName, InStrRev(sProjectFileName, "\") + 1)
+                    ' Keeps the file name, so C:\Proj\Invoice.acp gives Invoice.acp.
+                    Dim sProjectName As String = System.IO.Path.GetFileName(sProjectFileName)
 
                     AdminApplication.ActiveBatchClass.CustomStorageString("TM.Project") = modXML.DoUTF7Encoding(sProjectName)
 

@@ -148,6 +148,7 @@ Public Class MailroomValidationSetup
                             If sRes <> String.Empty Then wizardErrors.Add(sRes)
                         End If
 
+                        sRes = ""
                         If CheckNumberOfInstances(AdminApplication.ActiveBatchClass, sRes) = False Then
                             If sRes <> String.Empty Then wizardErrors.Add(sRes)
                         End If

@@ -107,6 +107,7 @@ Public Class MailroomVerificationSetup
 
             Case WizardEvents.OnCancel
                 Me.PublishErrorsGet = False
+                ClearBatchMappingSetup()
 
         End Select
 

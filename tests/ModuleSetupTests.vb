@@ -23,6 +23,31 @@ Public Class ModuleSetupTests
     End Sub
 
     <Fact>
+    Public Sub M1_InstancesOutOfOrderAreReportedOnceWithoutProject()
+        Dim setup = CreateByProgId("SyncTool_NET.MailroomValidationSetup")
+        setup.Application = NewApplication("LCI.Validation", "Extraction Server", "Extraction Validation 3", "Extraction Validation")
+
+        Send(setup, 1001)
+        Dim errors = Send(setup, 1001).Skip(1).ToList()
+
+        Assert.Equal(errors.Distinct().Count(), errors.Count)
+        Assert.NotEmpty(errors)
+    End Sub
+
+    <Fact>
+    Public Sub M2_AfterCancelVerificationSeesTheProjectSynchronizedMeanwhile()
+        Dim app = NewApplication("LCI.Verification", "Extraction Server", "Extraction Validation", "Scan", "Extraction Verification")
+        Dim setup = CreateByProgId("SyncTool_NET.MailroomVerificationSetup")
+        setup.Application = app
+        Assert.Empty(Send(setup, 1000))
+        Send(setup, 7)
+
+        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(CopySampleProject())
+
+        Assert.NotEmpty(Send(setup, 1000))
+    End Sub
+
+    <Fact>
     Public Sub M3_CorrectionAfterValidationIsAllowedAsWarningButIsAPublishError()
         Dim setup = CreateByProgId("SyncTool_NET.MailroomCorrectionSetup")
         setup.Application = NewApplication("LCI.Correction", "Extraction Server", "Extraction Validation", "Extraction Correction")

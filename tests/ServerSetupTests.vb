@@ -91,12 +91,8 @@ Public Class ServerSetupTests
         Assert.Equal("Extraction Server", m_IOEMSyncTool.ServerModule)
     End Sub
 
-    <Fact>
-    Public Sub S3_PublishErrorsReportAProjectChangedSinceSynchronization()
-        NewServer()
-        Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
-        Dim setup = AttachServerSetup(app)
-        Dim project = CopySampleProject()
+    ''' <summary>Points the batch class at the project, as synchronizing it does.</summary>
+    Private Sub PointAtSynchronizedProject(app As HostApplication, project As String)
         Dim loaded As New Kofax.Cascade.Project.CscProject()
         loaded.Load(project)
         With app.ActiveBatchClass
@@ -105,6 +101,32 @@ Public Class ServerSetupTests
             .CustomStorageString("TM.ProjectCheckSum") = CStr(loaded.ProjectCheckSum)
             .CustomStorageString("TM.GUID") = Guid.NewGuid().ToString()
         End With
+    End Sub
+
+    <Fact>
+    Public Sub S3_PublishCopiesTheProjectIntoTheCustomDataFolderUnderItsFileName()
+        NewServer()
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
+        Dim setup = AttachServerSetup(app)
+        Dim project = CopySampleProject()
+        File.WriteAllText(project, File.ReadAllText(project).Replace("<Foldering enabled=""true"">", "<Foldering enabled=""false"">"))
+        PointAtSynchronizedProject(app, project)
+        app.ActiveBatchClass.CustomStorageString("TM.COPYPROJECT") = "1"
+
+        Send(setup, 1001)
+        Dim errors = Send(setup, 1001)
+
+        Assert.True(File.Exists(Path.Combine(app.ActiveBatchClass.CustomDataFolder("LCI.Mailroom"), "Sample.fpr")), String.Join(vbLf, errors))
+        Assert.Equal("Sample.fpr", modXML.DoUTF7Decoding(app.ActiveBatchClass.CustomStorageString("TM.Project")))
+    End Sub
+
+    <Fact>
+    Public Sub S3_PublishErrorsReportAProjectChangedSinceSynchronization()
+        NewServer()
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
+        Dim setup = AttachServerSetup(app)
+        Dim project = CopySampleProject()
+        PointAtSynchronizedProject(app, project)
         Send(setup, 1001)
         Assert.DoesNotContain(Send(setup, 1001), Function(e) CStr(e).Contains("has changed"))
         Send(setup, 7)
