@@ -1,0 +1,37 @@
+Imports Kofax.Capture.AdminModule.InteropServices
+Imports SyncTool
+
+''' <summary>The user's side of the synchronization wizard: opened from the Batch Class menu, driven by its tools.</summary>
+Friend Module WizardCalls
+
+    ''' <summary>
+    ''' Opens the wizard from the Batch Class menu on a batch class that points at a copy of the
+    ''' sample project, waits until the project is shown, and acts on it; returns the host application.
+    ''' </summary>
+    Function OpenWizard(act As Action(Of frmMain2)) As HostApplication
+        Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
+        Dim setup = CreateByProgId("SyncTool_NET.MailroomServerSetup")
+        setup.Application = app
+        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(CopySampleProject())
+        WhileOpen(Of frmMain2)(Sub() Send(setup, 15, "Synchronize Extraction Project..."),
+                               Sub(wizard)
+                                   WaitFor(Function() wizard.Enabled AndAlso wizard.Tree_Classes.ListCount > 1)
+                                   act(wizard)
+                               End Sub)
+        Return app
+    End Function
+
+    ''' <summary>Clicks the project class and creates a document class with a form type for it.</summary>
+    Sub CreateDocumentClassFor(wizard As frmMain2, className As String)
+        ClickRow(wizard.Tree_Classes, wizard.Tree_Classes.FindStringExact(0, 0, className))
+        wizard.btnCreateDocClass.PerformClick()
+    End Sub
+
+    ''' <summary>Clicks the wizard's menu item of that caption, as the user does.</summary>
+    Sub ClickTool(wizard As frmMain2, caption As String)
+        Dim items = wizard.Controls.OfType(Of Control)().SelectMany(Function(c) c.Controls.OfType(Of MenuStrip)()).
+            SelectMany(Function(m) m.Items.OfType(Of ToolStripMenuItem)()).SelectMany(Function(m) m.DropDownItems.OfType(Of ToolStripItem)())
+        items.First(Function(i) i.Text.Replace("&", "") = caption).PerformClick()
+    End Sub
+
+End Module
