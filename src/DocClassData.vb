@@ -60,6 +60,10 @@ Public Class DocClassData
     ' The key comes from the name, so the same object is re-keyed; references held elsewhere see
     ' the new Name.
     Dim data As FormTypeData = _formTypeData(oldName.ToLower)
+    ' Its classes stay assigned: their result mappings follow the new name.
+    For Each mapping As ACResultMapping In data.ResultMappings.Values
+      mapping.FormTypeName = newName
+    Next
     data.Name = newName
     _formTypeData.Remove(oldName.ToLower)
     _formTypeData.Add(newName.ToLower, data)

@@ -87,6 +87,8 @@ Partial Public Class frmMain2
 				If (BatchMappingSetup.ProjectIsLoaded OrElse BatchMappingSetup.AlreadySynchronized) Then 'MFl#746
 					result = MessageBox.Show(My.Resources.frmMain2_lng.Msg_Question_LoadProject_Recover, MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
 					projectLoaded = (result = DialogResult.Yes)
+					' Cancel leaves the wizard as it was.
+					If result = DialogResult.Cancel Then Exit Sub
 				End If
 				' Cancel skips loading. If nothing was loaded, result stays Yes from its default,
 				' so the load runs with no prompt and projectLoaded stays False.
@@ -113,8 +115,6 @@ Partial Public Class frmMain2
 					BatchMappingSetup.ResetProject(project, projectLoaded)
 					If Len(errorText) > 0 Then MessageBox.Show(errorText, MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
 				End If
-				' This also runs after Cancel, so a project that was already loaded is shown and
-				' synchronized again.
 				If BatchMappingSetup.ProjectIsLoaded Then
 					ShowProject()
 					SyncProjectWithBatchClass()

@@ -581,7 +581,8 @@ Partial Public Class frmMain2
         Dim sOldName As String = Tree_DocClasses.CellText(e.index, e.colNum)
 
         'create new docClassData
-        If DocClassExistsOverall(newName) = True Then
+        Dim sameKeyData As DocClassData = BatchMappingSetup.GetDocClassData(newName)
+        If DocClassExistsOverall(newName) = True OrElse (sameKeyData IsNot Nothing AndAlso newName.ToLower <> sOldName.ToLower) Then
             ' The wait cursor set above is reset before the message, since this exit comes after
             ' it.
             Me.Cursor = Cursors.Default
@@ -591,13 +592,23 @@ Partial Public Class frmMain2
         End If
 
         ' The name is changed on the existing data, which is then removed under the old name and
-        ' added again so it is found by the new one.
+        ' added again so it is found by the new one. Its result mappings and field mappings go
+        ' with it.
         Dim newDocClassData As DocClassData = BatchMappingSetup.GetDocClassData(sOldName)
+        Dim oldFieldMapping As ACDocClassFieldMapping = newDocClassData.FieldMapping
         newDocClassData.Name = newName
+        For Each resultMapping As ACResultMapping In BatchMappingSetup.BatchMapping.ResultMappings.Values
+            If resultMapping.DocumentClassName = sOldName Then resultMapping.DocumentClassName = newName
+        Next
+        BatchMappingSetup.BatchMapping.FieldMappings.Remove(sOldName.ToLower)
 
         'remove old DocClass and add the new docClass
         BatchMappingSetup.RemoveDocClassData(sOldName)
         BatchMappingSetup.AddDocClassData(newDocClassData)
+        For Each fieldMapping As KeyValuePair(Of String, ACFieldMapping) In oldFieldMapping.FieldMappings
+            newDocClassData.FieldMapping.FieldMappings.Add(fieldMapping.Key, fieldMapping.Value)
+        Next
+        newDocClassData.FieldMapping.ClsResultField = oldFieldMapping.ClsResultField
 
         Me.Cursor = Cursors.Default
 

@@ -107,7 +107,7 @@ Partial Public Class frmMain2
 
                         classData = BatchMappingSetup.GetDocClassData(Tree_DocClasses.CellText(Tree_DocClasses.ListIndex, 0))
 
-                        bEnable = classData.ExistsInCapture
+                        bEnable = classData IsNot Nothing AndAlso classData.ExistsInCapture
                     End If
 
                     ' Items that already exist in Capture cannot be deleted or renamed. Only new

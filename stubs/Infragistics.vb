@@ -548,10 +548,14 @@ Namespace Infragistics.Win.UltraWinTabControl
                     Next
                 End If
                 If Not same Then
+                    ' Only the pages that change are removed or inserted: under Mono, clearing the
+                    ' pages while one holds the focus reads the selected tab from an empty collection.
                     SuspendLayout()
-                    TabPages.Clear()
-                    For Each p In wanted
-                        TabPages.Add(p)
+                    For Each p In TabPages.Cast(Of TabPage)().Except(wanted).ToList()
+                        TabPages.Remove(p)
+                    Next
+                    For i = 0 To wanted.Count - 1
+                        If Not TabPages.Contains(wanted(i)) Then TabPages.Insert(i, wanted(i))
                     Next
                     ResumeLayout()
                 End If

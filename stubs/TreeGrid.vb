@@ -871,7 +871,12 @@ Namespace Kofax.Memphis.TreeGrid
                 RaiseEvent ToolTipCell(Me, e)
                 text = If(e.text, "")
             End If
-            _tip.SetToolTip(_grid, text)
+            ' Shown and hidden directly: Mono's ToolTip arms only when the pointer enters the grid.
+            If text = "" Then
+                _tip.Hide(_grid)
+            Else
+                _tip.Show(text, _grid, _grid.PointToClient(Cursor.Position) + New Size(0, 20))
+            End If
         End Sub
 #End Region
 
@@ -914,6 +919,8 @@ Namespace Kofax.Memphis.TreeGrid
             _editArmed = False
             AddHandler ed.GotFocus, Sub(s, e) If s Is _editor Then _editArmed = True
             AddHandler ed.LostFocus, AddressOf EditorLostFocus
+            ' Enter and Escape go to the editor, not to the grid around it.
+            AddHandler ed.PreviewKeyDown, Sub(s, e) e.IsInputKey = e.IsInputKey OrElse e.KeyCode = Keys.Enter OrElse e.KeyCode = Keys.Escape
             _grid.Controls.Add(ed)
             ed.BringToFront()
             ' Focus after the current message (a menu that started the edit gives focus back first).

@@ -3,7 +3,8 @@ Friend Module FormCalls
 
     ''' <summary>
     ''' Runs start; once a form of type T is shown, runs act on it (act closes it). Fails when
-    ''' no such form opened or act failed; a failed act closes the form, answering Yes to a question.
+    ''' no such form opened or act failed; a failed act drops the answers still waiting and closes
+    ''' the form, answering Yes to a question.
     ''' </summary>
     Sub WhileOpen(Of T As Form)(start As Action, act As Action(Of T))
         Dim acted As Boolean = False
@@ -18,6 +19,9 @@ Friend Module FormCalls
                                        act(form)
                                    Catch ex As Exception
                                        failure = ex
+                                       For Each waiting In _waitingAnswers.ToList()
+                                           waiting.Dispose()
+                                       Next
                                        AnswerNext("Yes")
                                        form.Close()
                                    End Try
@@ -32,6 +36,8 @@ Friend Module FormCalls
         Assert.True(acted, GetType(T).Name & " did not open")
     End Sub
 
+    Private ReadOnly _waitingAnswers As New List(Of Timer)
+
     ''' <summary>
     ''' Answers the next message box the program shows with the button of that caption; returns
     ''' the list that then holds the box's title and text.
@@ -39,6 +45,8 @@ Friend Module FormCalls
     Function AnswerNext(buttonCaption As String) As List(Of String)
         Dim titles As New List(Of String)
         Dim timer As New Timer With {.Interval = 50}
+        _waitingAnswers.Add(timer)
+        AddHandler timer.Disposed, Sub() _waitingAnswers.Remove(timer)
         AddHandler timer.Tick, Sub()
                                    Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
                                    If box Is Nothing Then Return
@@ -51,11 +59,39 @@ Friend Module FormCalls
         Return titles
     End Function
 
+    ''' <summary>
+    ''' Chooses the file in the next file dialog the program opens, as the user types its name and
+    ''' clicks Open.
+    ''' </summary>
+    Sub ChooseFile(fileName As String)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm")
+                                   If dialog Is Nothing Then Return
+                                   timer.Dispose()
+                                   Descendants(dialog).OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = fileName
+                                   Descendants(dialog).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                               End Sub
+        timer.Start()
+    End Sub
+
+    ''' <summary>Types the text into the tree grid's open cell editor and presses the key there.</summary>
+    Sub TypeIntoEditor(tree As Control, text As String, Optional key As Keys = Keys.Enter)
+        Dim editor = FindGrid(tree).Controls.OfType(Of TextBox)().Single()
+        editor.Text = text
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(editor, {New KeyEventArgs(key)})
+    End Sub
+
+    Private Function Descendants(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
     ''' <summary>Clicks a cell of the tree grid's row (rows expanded), as the mouse does.</summary>
-    Sub ClickRow(tree As Control, row As Integer, Optional column As Integer = 0)
+    Sub ClickRow(tree As Control, row As Integer, Optional column As Integer = 0, Optional button As MouseButtons = MouseButtons.Left)
         Dim grid = FindGrid(tree)
+        Application.DoEvents()
         Dim cell = grid.GetCellDisplayRectangle(column, row, False)
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, If(column = 0, cell.Right - 4, cell.Left + 4), cell.Top + cell.Height \ 2, 0)
+        Dim args As New MouseEventArgs(button, 1, If(column = 0, cell.Right - 4, cell.Left + 4), cell.Top + cell.Height \ 2, 0)
         For Each name In {"OnMouseDown", "OnMouseUp"}
             GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {args})
         Next

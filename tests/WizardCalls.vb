@@ -34,4 +34,19 @@ Friend Module WizardCalls
         items.First(Function(i) i.Text.Replace("&", "") = caption).PerformClick()
     End Sub
 
+    ''' <summary>Clicks the item of that caption in the wizard's open context menu.</summary>
+    Sub ClickPopupItem(wizard As frmMain2, caption As String)
+        Dim popups = DirectCast(wizard.utmMain.GetType().GetField("_popups", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(wizard.utmMain), IDictionary(Of String, ContextMenuStrip))
+        Dim menu = popups.Values.Single(Function(m) m.Visible)
+        menu.Items.OfType(Of ToolStripItem)().First(Function(i) i.Text.Replace("&", "") = caption).PerformClick()
+        menu.Close()
+    End Sub
+
+    ''' <summary>Renames the document classes tree's row through the Rename tool, ending with Enter.</summary>
+    Sub RenameRow(wizard As frmMain2, row As Integer, newName As String)
+        ClickRow(wizard.Tree_DocClasses, row)
+        ClickTool(wizard, "Rename")
+        TypeIntoEditor(wizard.Tree_DocClasses, newName)
+    End Sub
+
 End Module

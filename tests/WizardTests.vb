@@ -132,4 +132,147 @@ Public Class WizardTests
         Assert.Equal("", shown)
     End Sub
 
+    <Fact>
+    Public Sub W2_LoadProjectAsksFirstAndCancelLeavesTheWizardAsItWas()
+        Dim other = CopySampleProject()
+        Dim question As List(Of String) = Nothing
+        Dim afterCancel As New List(Of Object)
+        Dim loaded As String = Nothing
+        OpenWizard(Sub(wizard)
+                       CreateDocumentClassFor(wizard, "Letter")
+                       ClickRow(wizard.Tree_DocClasses, 0)
+                       ChooseFile(other)
+                       question = AnswerNext("Cancel")
+                       ClickTool(wizard, "Load Project...")
+                       afterCancel.AddRange({wizard.BatchMappingSetup.GetDocClassDataCount(), wizard.BatchMappingSetup.BatchMapping.ResultMappings.Count, wizard.BatchMappingSetup.Project.FileName})
+                       ChooseFile(other)
+                       AnswerNext("Yes")
+                       ClickTool(wizard, "Load Project...")
+                       loaded = wizard.BatchMappingSetup.Project.FileName
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.Equal("Do you want to load this project?", question(1))
+        Assert.Equal({CObj(1), 1, afterCancel(2)}, afterCancel)
+        Assert.NotEqual(other, afterCancel(2))
+        Assert.Equal(other, loaded)
+    End Sub
+
+    <Fact>
+    Public Sub W3_W8_AnUnassignedFormTypeIsOfferedWhenClassesAreAssignedToItsDocumentClass()
+        Dim unassigned As Integer = -1
+        Dim shown As String = Nothing
+        OpenWizard(Sub(wizard)
+                       CreateDocumentClassFor(wizard, "Letter")
+                       ClickTool(wizard, "Form Type ...")
+                       unassigned = wizard.BatchMappingSetup.GetDocClassData("Letter").GetFormTypeData("New Form Type").ResultMappings.Count
+                       ClickRow(wizard.Tree_DocClasses, 0)
+                       ClickRow(wizard.Tree_Classes, wizard.Tree_Classes.FindStringExact(0, 0, "DomesticInvoice"))
+                       WhileOpen(Of frmSelectFormType)(Sub() wizard.btnAssignClasses.PerformClick(),
+                                                       Sub(form)
+                                                           form.lstFormTypes.SelectedItem = "New Form Type"
+                                                           form.btnOK.PerformClick()
+                                                       End Sub)
+                       shown = wizard.Tree_Classes.CellText(wizard.Tree_Classes.FindStringExact(0, 0, "DomesticInvoice"), 1)
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.Equal(0, unassigned)
+        Assert.Equal("New Form Type", shown)
+    End Sub
+
+    <Fact>
+    Public Sub W7_NewFormTypeIsMadeForTheSelectedClassInTheDocumentClass()
+        Dim assigned As Boolean
+        OpenWizard(Sub(wizard)
+                       CreateDocumentClassFor(wizard, "Letter")
+                       ClickRow(wizard.Tree_Classes, wizard.Tree_Classes.FindStringExact(0, 0, "DomesticInvoice"))
+                       wizard.btnCreateFormType.PerformClick()
+                       assigned = wizard.BatchMappingSetup.GetDocClassData("Letter").GetFormTypeData("FT_DomesticInvoice").ResultMappingExists("DomesticInvoice")
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.True(assigned)
+    End Sub
+
+    <Fact>
+    Public Sub W9_RenamedNewDocumentClassAndFormTypeKeepTheirClassesAndFields()
+        Dim kept As New List(Of Object)
+        OpenWizard(Sub(wizard)
+                       CreateDocumentClassFor(wizard, "Letter")
+                       wizard.btnNext.PerformClick()
+                       wizard.btnAllFieldsToIndexFields.PerformClick()
+                       wizard.btnPrevious.PerformClick()
+                       RenameRow(wizard, 0, "Letters")
+                       RenameRow(wizard, 1, "FT_Letters")
+                       Dim letters = wizard.BatchMappingSetup.GetDocClassData("Letters")
+                       kept.AddRange({letters.GetFormTypeData("FT_Letters").ResultMappingExists("Letter"), letters.GetFieldMapping("Sender")?.ACFieldName})
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.Equal({CObj(True), "Sender"}, kept)
+    End Sub
+
+    <Fact>
+    Public Sub W9_RenameRefusesAnEmptyNameAndANameThatDiffersOnlyInCase()
+        Dim empty As List(Of String) = Nothing
+        Dim duplicate As List(Of String) = Nothing
+        Dim names As New List(Of String)
+        OpenWizard(Sub(wizard)
+                       ClickTool(wizard, "Batch Class ...")
+                       ClickTool(wizard, "Batch Class ...")
+                       empty = AnswerNext("OK")
+                       RenameRow(wizard, 0, " ")
+                       duplicate = AnswerNext("OK")
+                       RenameRow(wizard, 1, "DOCUMENTS1")
+                       names.AddRange({wizard.Tree_DocClasses.CellText(0, 0), wizard.Tree_DocClasses.CellText(1, 0)})
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.Equal("It is not allowed to create a document class with an empty name.", empty(1))
+        Assert.Equal("Enter unique name", duplicate(1))
+        Assert.Equal({"Documents1", "Documents2"}, names)
+    End Sub
+
+    <Fact>
+    Public Sub W11_ExpandAllFromTheProjectMenuOpensEveryClass()
+        Dim expanded As Boolean
+        OpenWizard(Sub(wizard)
+                       Dim invoice = wizard.Tree_Classes.FindStringExact(0, 0, "Invoice")
+                       wizard.Tree_Classes.ItemExpand(invoice) = False
+                       ClickRow(wizard.Tree_Classes, 0, button:=MouseButtons.Right)
+                       ClickPopupItem(wizard, "Expand All")
+                       expanded = wizard.Tree_Classes.ItemExpand(invoice)
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.True(expanded)
+    End Sub
+
+    <Fact>
+    Public Sub W13_HelpShowsTheTopicOfTheStep()
+        Dim topics As New List(Of String)
+        OpenWizard(Sub(wizard)
+                       CreateDocumentClassFor(wizard, "Letter")
+                       For Each stepButton In {Nothing, wizard.btnNext}
+                           stepButton?.PerformClick()
+                           Dim help = AnswerNext("OK")
+                           wizard.btnHelp.PerformClick()
+                           WaitFor(Function() help.Count > 0)
+                           topics.Add(help(1).Split(ChrW(13))(0))
+                       Next
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.EndsWith("/SynchronizationTool/default.htm#context=3", topics(0))
+        Assert.EndsWith("/SynchronizationTool/default.htm#context=4", topics(1))
+    End Sub
+
 End Class
