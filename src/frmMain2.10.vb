@@ -391,6 +391,7 @@ Partial Public Class frmMain2
             oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sType.ToLower).FieldMapping(sNewXFolderFieldName)
         End If
 
+        oACFolderFieldMapping.Verify = CBool(Me.Tree_FolderFields.ItemDataTag(nRow))
         Me.UpdateFolderFieldInTree(nRow, oACFolderFieldMapping)
 
         Me.UpdateTools(eSteps.esFolderFields)
@@ -484,7 +485,7 @@ Partial Public Class frmMain2
 
             acFieldName = uniqueName
         Else
-            oACFolderFieldMapping = oFolderClassData.GetFolderFieldMapping(sXFolderFieldName)
+            oACFolderFieldMapping = oFolderClassData.FolderMapping.FieldMappings(sXFolderFieldName.ToLower)
             ' An existing Capture field with no Cascade field yet is claimed under the same name,
             ' so no duplicate field is created.
             If (Not oACFolderFieldMapping Is Nothing) AndAlso (Len(oACFolderFieldMapping.XFolderFieldName) = 0) Then
@@ -607,7 +608,7 @@ Partial Public Class frmMain2
         ' Return true if a field with given name (name passed by Parameter) already
         ' exists in current folder class.
 
-        Return Not oFolderClassData.GetFolderFieldMapping(fieldName) Is Nothing
+        Return oFolderClassData.FolderMapping.FieldMappings.ContainsKey(fieldName.ToLower)
     End Function
 
 #End Region

@@ -208,6 +208,7 @@ Partial Public Class frmMain2
         SetItemPictureIDispatch(Tree_FolderFields, newRow, IconIndexField)
 
         colinfo = BatchMappingSetup.BatchMapping.BatchFieldMapping(folderField.Name)
+        Tree_FolderFields.ItemDataTag(newRow) = CInt(Not (folderField.VerificationMode = CscVerificationMode.CscNone Or folderField.VerificationMode = -1))
         If colinfo Is Nothing Then
           ' "No index fields available" means nothing at all is mapped. "None" means other fields
           ' are mapped but not this one.
@@ -220,9 +221,6 @@ Partial Public Class frmMain2
           ' only a mapped field can be a display field.
           SetCellPictureIDispatch(Tree_FolderFields, 2, newRow, IconUncheckedDeactivated)
         Else
-          ' At this level the verification flag is set only for mapped fields. Unmapped rows keep
-          ' the default tag.
-          Tree_FolderFields.ItemDataTag(newRow) = CInt(Not (folderField.VerificationMode = CscVerificationMode.CscNone Or folderField.VerificationMode = -1))
           Tree_FolderFields.CellText(newRow, 1) = colinfo.ACFolderFieldName
           If colinfo.ExistsInAC Then
             SetCellPictureIDispatch(Tree_FolderFields, 1, newRow, IconIndexField)

@@ -230,8 +230,9 @@ Partial Public Class frmMain2
                                 sFieldname = Tree_FolderFields.CellText(e.index, 1)
 
                                 Dim oFieldMapping As ACFolderFieldMapping = _
-                                oFolderClassData.FolderMapping.FieldMappings(sFieldname.ToLower)
+                                oFolderClassData?.FolderMapping.FieldMappings(sFieldname.ToLower)
 
+                                If oFieldMapping Is Nothing Then Exit Sub
                                 If oFieldMapping.UseAsDisplayField Then
                                     oFieldMapping.UseAsDisplayField = False
                                     Tree_FolderFields.CellPicture(e.index, 2) = picUnchecked.Image
