@@ -823,7 +823,7 @@ Public Class BatchMappingSetup
                                             Dim oIdx As IIndexField
                                             oIdx = docClass.IndexFields(column.ACColName)
                                             If oIdx.Name <> column.ACColName Then
-                                                MessageBox.Show(String.Format(My.Resources.BatchMappingSetup_lng.UnSupportedCharsInColumnName, fm.ACFieldName), MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                                MessageBox.Show(String.Format(My.Resources.BatchMappingSetup_lng.UnSupportedCharsInColumnName, column.ACColName), MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                                                 Return False
                                             End If
                                             docClass.CreateTableDefinition(fm.ACFieldName, oIdx, Nothing)
@@ -858,7 +858,7 @@ Public Class BatchMappingSetup
                                         Dim oIdx As IIndexField
                                         oIdx = docClass.IndexFields(column.ACColName)
                                         If oIdx.Name <> column.ACColName Then
-                                            MessageBox.Show(String.Format(My.Resources.BatchMappingSetup_lng.UnSupportedCharsInColumnName, fm.ACFieldName), MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                            MessageBox.Show(String.Format(My.Resources.BatchMappingSetup_lng.UnSupportedCharsInColumnName, column.ACColName), MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                                             Return False
                                         End If
                                         oIdx.MoveIndexFieldToTable(oTableDef, Nothing)
