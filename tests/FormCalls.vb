@@ -82,7 +82,8 @@ Friend Module FormCalls
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(editor, {New KeyEventArgs(key)})
     End Sub
 
-    Private Function Descendants(parent As Control) As IEnumerable(Of Control)
+    ''' <summary>The controls inside the parent, at every depth.</summary>
+    Function Descendants(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
     End Function
 

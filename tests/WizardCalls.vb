@@ -6,13 +6,16 @@ Friend Module WizardCalls
 
     ''' <summary>
     ''' Opens the wizard from the Batch Class menu on a batch class that points at a copy of the
-    ''' sample project, waits until the project is shown, and acts on it; returns the host application.
+    ''' sample project (its text changed by editProject where given), waits until the project is
+    ''' shown, and acts on it; returns the host application.
     ''' </summary>
-    Function OpenWizard(act As Action(Of frmMain2)) As HostApplication
+    Function OpenWizard(act As Action(Of frmMain2), Optional editProject As Func(Of String, String) = Nothing) As HostApplication
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
         Dim setup = CreateByProgId("SyncTool_NET.MailroomServerSetup")
         setup.Application = app
-        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(CopySampleProject())
+        Dim project = CopySampleProject()
+        If editProject IsNot Nothing Then File.WriteAllText(project, editProject(File.ReadAllText(project)))
+        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(project)
         WhileOpen(Of frmMain2)(Sub() Send(setup, 15, "Synchronize Extraction Project..."),
                                Sub(wizard)
                                    WaitFor(Function() wizard.Enabled AndAlso wizard.Tree_Classes.ListCount > 1)

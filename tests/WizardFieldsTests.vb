@@ -28,7 +28,7 @@ Public Class WizardFieldsTests
         OpenWizard(Sub(wizard)
                        ToFields(wizard)
                        wizard.btnAllFieldsToIndexFields.PerformClick()
-                       Click(wizard.Tree_Fields, wizard.Tree_Fields.FindStringExact(0, 0, "Sender"), 2)
+                       ClickRow(wizard.Tree_Fields, wizard.Tree_Fields.FindStringExact(0, 0, "Sender"), 2)
                        shown = wizard.Tree_DC.CellText(wizard.Tree_DC.ListIndex, 1)
                        Close(wizard)
                    End Sub)
@@ -61,7 +61,7 @@ Public Class WizardFieldsTests
                        ToFolderFields(wizard)
                        TypeIn("BatchNo", AddressOf wizard.btnNewFolderField.PerformClick)
                        Choose(wizard.Tree_FolderFields, 0, "BatchNo")
-                       Click(wizard.Tree_FC, 1)
+                       ClickRow(wizard.Tree_FC, 1)
                        TypeIn("Number", AddressOf wizard.btnNewFolderField.PerformClick)
                        Choose(wizard.Tree_FolderFields, 0, "Number")
                        refused = TypeIn("Number", AddressOf wizard.btnNewFolderField.PerformClick)
@@ -81,15 +81,15 @@ Public Class WizardFieldsTests
                        ToFields(wizard)
                        wizard.btnNext.PerformClick()
                        wizard.btnNext.PerformClick()
-                       Click(wizard.Tree_FC, 1)
-                       Click(wizard.Tree_FolderFields, 0, 2)
+                       ClickRow(wizard.Tree_FC, 1)
+                       ClickRow(wizard.Tree_FolderFields, 0, 2)
                        wizard.btnPrevious.PerformClick()
                        wizard.btnAllNewFolderAndAssign.PerformClick()
                        wizard.btnNext.PerformClick()
-                       Click(wizard.Tree_FC, 1)
-                       Click(wizard.Tree_FolderFields, 1)
+                       ClickRow(wizard.Tree_FC, 1)
+                       ClickRow(wizard.Tree_FolderFields, 1)
                        wizard.btnFieldToFolderField.PerformClick()
-                       Click(wizard.Tree_FolderFields, 0, 2)
+                       ClickRow(wizard.Tree_FolderFields, 0, 2)
                        shown = wizard.BatchMappingSetup.GetFolderClassData("customer").DisplayFieldText
                        Close(wizard)
                    End Sub)
@@ -101,19 +101,18 @@ Public Class WizardFieldsTests
     Public Sub W22_W23_SelectedFieldTakesTheProjectsVerifyFlagAndANewFieldOfItsName()
         Dim names As List(Of String) = Nothing
         Dim verify As New List(Of Boolean)
-        OpenWizardOn(Function(project) project.Replace("""BatchReference"" verification=""None""", """BatchReference"" verification=""Always"""),
-                     Sub(wizard)
-                         ToFolderFields(wizard)
-                         wizard.btnFieldToFolderField.PerformClick()
-                         Click(wizard.Tree_FC, 1)
-                         TypeIn("CustomerNumber", AddressOf wizard.btnNewFolderField.PerformClick)
-                         wizard.btnFieldToFolderField.PerformClick()
-                         Dim customer = wizard.BatchMappingSetup.GetFolderClassData("customer").FolderMapping
-                         names = customer.FieldMappings.Values.Select(Function(m) m.ACFolderFieldName).ToList()
-                         verify.Add(wizard.BatchMappingSetup.BatchMapping.BatchFieldMapping("BatchReference").Verify)
-                         verify.Add(customer.FieldMapping("CustomerNumber").Verify)
-                         Close(wizard)
-                     End Sub)
+        OpenWizard(Sub(wizard)
+                       ToFolderFields(wizard)
+                       wizard.btnFieldToFolderField.PerformClick()
+                       ClickRow(wizard.Tree_FC, 1)
+                       TypeIn("CustomerNumber", AddressOf wizard.btnNewFolderField.PerformClick)
+                       wizard.btnFieldToFolderField.PerformClick()
+                       Dim customer = wizard.BatchMappingSetup.GetFolderClassData("customer").FolderMapping
+                       names = customer.FieldMappings.Values.Select(Function(m) m.ACFolderFieldName).ToList()
+                       verify.Add(wizard.BatchMappingSetup.BatchMapping.BatchFieldMapping("BatchReference").Verify)
+                       verify.Add(customer.FieldMapping("CustomerNumber").Verify)
+                       Close(wizard)
+                   End Sub, Function(project) project.Replace("""BatchReference"" verification=""None""", """BatchReference"" verification=""Always"""))
 
         Assert.Equal({"CustomerNumber"}, names)
         Assert.Equal({True, True}, verify)
@@ -139,23 +138,13 @@ Public Class WizardFieldsTests
         wizard.Close()
     End Sub
 
-    ''' <summary>Lets the tree show what changed, then clicks the cell as the mouse does.</summary>
-    Private Shared Sub Click(tree As Control, row As Integer, Optional column As Integer = 0)
-        Application.DoEvents()
-        ClickRow(tree, row, column)
-    End Sub
-
     ''' <summary>Opens the row's column 1 combo and picks the item, as the mouse does.</summary>
     Private Shared Sub Choose(tree As Control, row As Integer, item As String)
-        Click(tree, row, 1)
-        Dim list = Combo(tree)
+        ClickRow(tree, row, 1)
+        Dim list = Descendants(tree).OfType(Of ComboBox)().First()
         list.SelectedItem = item
         GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
     End Sub
-
-    Private Shared Function Combo(parent As Control) As ComboBox
-        Return parent.Controls.Cast(Of Control)().Select(Function(c) If(TryCast(c, ComboBox), Combo(c))).FirstOrDefault(Function(c) c IsNot Nothing)
-    End Function
 
     ''' <summary>
     ''' Runs start, typing the text into the input box it opens; returns the texts of the message
@@ -176,20 +165,5 @@ Public Class WizardFieldsTests
         End Using
         Return shown
     End Function
-
-    ''' <summary>Opens the wizard as OpenWizard does, on a copy of the sample project changed by edit.</summary>
-    Private Shared Sub OpenWizardOn(edit As Func(Of String, String), act As Action(Of frmMain2))
-        Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
-        Dim setup = CreateByProgId("SyncTool_NET.MailroomServerSetup")
-        setup.Application = app
-        Dim project = CopySampleProject()
-        File.WriteAllText(project, edit(File.ReadAllText(project)))
-        app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(project)
-        WhileOpen(Of frmMain2)(Sub() Send(setup, 15, "Synchronize Extraction Project..."),
-                               Sub(wizard)
-                                   WaitFor(Function() wizard.Enabled AndAlso wizard.Tree_Classes.ListCount > 1)
-                                   act(wizard)
-                               End Sub)
-    End Sub
 
 End Class
