@@ -14,7 +14,7 @@
 '       </TableModel>
 '     </TableModels>
 '     <Classes>
-'       <Class name="Invoice" showInKeyingModules="true" useExternalExtraction="false"
+'       <Class name="Invoice" showInKeyingModules="true"
 '              validClassificationResult="true" hasFieldsToCorrect="...">
 '         <Field name="Number" type="field|table" tableModel="LineItems"
 '                verification="None" showInCorrection="false"/> ...
@@ -37,7 +37,7 @@
 ' true/false/1/0. verification: Unknown (-1), Always (0), Conditional (1), None (2), or the number.
 ' layoutClassification: Default, Trained, None (2); contentClassification: Default, Trained,
 ' Instructional, None (3); absent means None. Defaults: showInKeyingModules, validClassificationResult
-' true; useExternalExtraction, showInCorrection, derived false; hasFieldsToCorrect = any field with
+' true; showInCorrection, derived false; hasFieldsToCorrect = any field with
 ' showInCorrection. Relative paths (also with "\") are relative to the .fpr's folder; a classifier
 ' attribute left out means "not trained". Copy copies the .fpr, the classifier files and <Files>.
 
@@ -331,12 +331,11 @@ Namespace Kofax.Cascade.Project
     End Class
 
     Public Class CscClass
-        Friend Sub New(name As String, fields As CscFieldDefs, showInKeyingModules As Boolean, useExternalExtraction As Boolean,
+        Friend Sub New(name As String, fields As CscFieldDefs, showInKeyingModules As Boolean,
                        hasFieldsToCorrect As Boolean, validClassificationResult As Boolean)
             Me.Name = name
             Me.Fields = fields
             Me.ShowInKeyingModules = showInKeyingModules
-            Me.UseExternalExtraction = useExternalExtraction
             Me.HasFieldsToCorrect = hasFieldsToCorrect
             Me.ValidClassificationResult = validClassificationResult
         End Sub
@@ -345,7 +344,6 @@ Namespace Kofax.Cascade.Project
         ''' Own fields plus those inherited from the parent classes.
         Public ReadOnly Property Fields As CscFieldDefs
         Public ReadOnly Property ShowInKeyingModules As Boolean
-        Public ReadOnly Property UseExternalExtraction As Boolean
         Public ReadOnly Property HasFieldsToCorrect As Boolean
         Public ReadOnly Property ValidClassificationResult As Boolean
     End Class
@@ -666,7 +664,7 @@ Namespace Kofax.Cascade.Project
                     Throw Bad(String.Format("class '{0}' defines field '{1}' twice.", name, fieldName))
                 End If
             Next
-            Dim cls As New CscClass(name, fields, Bool(e, "showInKeyingModules", True), Bool(e, "useExternalExtraction", False),
+            Dim cls As New CscClass(name, fields, Bool(e, "showInKeyingModules", True),
                                     Bool(e, "hasFieldsToCorrect", fields.Items.Any(Function(f) f.ShowInCorrection)), Bool(e, "validClassificationResult", True))
             _c.AllClasses.Add(cls)
             For Each s In e.Elements("Class")

@@ -241,14 +241,12 @@ Namespace Kofax.Capture.AdminModule.InteropServices
 
     ''' <summary>A menu entry a plug-in added with AddMenu, with the module that added it.</summary>
     Public Class HostMenuEntry
-        Public Sub New(moduleId As String, menuId As String, text As String, parentMenu As String, tag As String)
-            Me.ModuleID = moduleId : Me.MenuId = menuId : Me.Text = text : Me.ParentMenu = parentMenu : Me.Tag = tag
+        Public Sub New(moduleId As String, text As String, parentMenu As String)
+            Me.ModuleID = moduleId : Me.Text = text : Me.ParentMenu = parentMenu
         End Sub
         Public ReadOnly Property ModuleID As String
-        Public ReadOnly Property MenuId As String
         Public ReadOnly Property Text As String
         Public ReadOnly Property ParentMenu As String
-        Public ReadOnly Property Tag As String
     End Class
 
     ''' <summary>
@@ -309,7 +307,7 @@ Namespace Kofax.Capture.AdminModule.InteropServices
         End Property
 
         Public Sub AddMenu(menuId As String, menuText As String, parentMenu As String, tag As String) Implements IAdminApplication.AddMenu
-            _data.Menus.Add(New HostMenuEntry(ModuleID, menuId, menuText, parentMenu, tag))
+            _data.Menus.Add(New HostMenuEntry(ModuleID, menuText, parentMenu))
         End Sub
 
         ''' <summary>The batch class set as active, else the first one, else Nothing.</summary>
@@ -793,20 +791,16 @@ Namespace Kofax.Capture.BatchDef
     Public Class ACConfig
         Private ReadOnly _serverPath As String
 
-        ''' <summary>Active configuration sets of other servers, by server path.</summary>
-        Public Shared ReadOnly Property ServerConfigurationSets As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-
         Public Sub New(serverPath As String)
             _serverPath = If(serverPath, "").TrimEnd("\"c, "/"c)
         End Sub
 
-        ''' <summary>The host's own set for the host's server path, else the set registered for that path, else "".</summary>
+        ''' <summary>The host's own set for the host's server path; "" for any other server.</summary>
         Public ReadOnly Property ActiveConfigurationSet As String
             Get
                 Dim backend = Global.Kofax.Capture.Backend.CaptureBackend.Default
                 If String.Equals(_serverPath, If(backend.CaptureInfo.ServerPath, "").TrimEnd("\"c, "/"c), StringComparison.OrdinalIgnoreCase) Then Return backend.Configuration.ActiveConfigurationSet
-                Dim value As String = Nothing
-                Return If(ServerConfigurationSets.TryGetValue(_serverPath, value), value, "")
+                Return ""
             End Get
         End Property
     End Class

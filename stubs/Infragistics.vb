@@ -201,9 +201,6 @@ Namespace Infragistics.Win.UltraWinToolTip
 
         Public Sub New(toolTipText As String, toolTipImage As Infragistics.Win.ToolTipImage, toolTipTitle As String, enabled As Infragistics.Win.DefaultableBoolean)
             _text = toolTipText
-            Me.ToolTipImage = toolTipImage
-            Me.ToolTipTitle = toolTipTitle
-            Me.Enabled = enabled
         End Sub
 
         Public Property ToolTipText As String
@@ -216,9 +213,6 @@ Namespace Infragistics.Win.UltraWinToolTip
             End Set
         End Property
 
-        Public Property ToolTipImage As Infragistics.Win.ToolTipImage
-        Public Property ToolTipTitle As String
-        Public Property Enabled As Infragistics.Win.DefaultableBoolean
     End Class
 
     ''' <summary>Wraps a WinForms ToolTip.</summary>

@@ -108,6 +108,11 @@ Namespace Kofax.Shared
                 MessageBox.Show("No help is installed.", title)
                 Return
             End If
+            OpenTopic(root, moduleName, contextId, title)
+        End Sub
+
+        ''' <summary>Opens root/moduleName/default.htm at the topic; shows the address when nothing opens it.</summary>
+        Friend Sub OpenTopic(root As String, moduleName As String, contextId As Integer, title As String)
             Dim address = root.TrimEnd("/"c, "\"c) & "/" & moduleName & "/default.htm#context=" & contextId
             Try
                 Process.Start(address)
@@ -136,12 +141,7 @@ Namespace Kofax.Transformation.Shared
         Public Sub Show(contextId As Integer)
             Dim root = _helpPath()
             If String.IsNullOrEmpty(root) Then root = _defaultRoot
-            Dim address = root.TrimEnd("/"c, "\"c) & "/" & _module & "/default.htm#context=" & contextId
-            Try
-                Process.Start(address)
-            Catch ex As Exception
-                MessageBox.Show(address & vbCrLf & ex.Message, _module)
-            End Try
+            Global.Kofax.Shared.modHelp.OpenTopic(root, _module, contextId, _module)
         End Sub
     End Class
 
