@@ -81,6 +81,7 @@ Public Class ACBatchMappingSetup
             Runtime.InteropServices.Marshal.ReleaseComObject(m_oProject)
             m_oProject = Nothing
         End If
+        RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf CurrentDomain_AssemblyResolve
     End Sub
 
     Friend Function GetGlobalColName(ByVal nGlobalColID As Integer) As String
@@ -511,6 +512,7 @@ Public Class ACBatchMappingSetup
             m_oDocClasses = New Kofax.[Shared].DiagnosticSortedList(Of String, clsDocClassData)
             m_oFolderClasses = New Kofax.[Shared].DiagnosticSortedList(Of String, clsFolderClassData)
 
+            m_nDocClassDataIndex = 0
             m_oACBatchMapping.ClearMapping()
             m_oACBatchMapping.InitializeMapping(m_oProject, bRecover)
         End If
@@ -539,8 +541,9 @@ Public Class ACBatchMappingSetup
                 m_bProjectIsLoaded = False
             End If
 
-        Catch
+        Catch ex As Exception
             m_ProjectFilename = ""
+            m_ProjectLoadErrors = ex.Message
             m_bProjectIsLoaded = False
         End Try
 
@@ -565,6 +568,7 @@ Public Class ACBatchMappingSetup
 
     Public Sub UnloadProject()
         m_oProject = Nothing
+        m_bProjectIsLoaded = False
         m_ProjectLoadErrors = String.Empty
         ' Assigning Nothing to a WithEvents field detaches its handlers. BatchMapping returns
         ' Nothing afterwards.

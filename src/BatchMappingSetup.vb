@@ -55,15 +55,14 @@ Public Class BatchMappingSetup
 #Region " Events "
 
     Private Sub m_oACBatchMapping_ACDocumentClassForSetup(ByVal oDocumentClass As IDocumentClass) Handles _batchMapping.ACDocumentClassForSetup
-        ' A Static local in an instance method lives as long as the instance. Nothing resets
-        ' it, so the index keeps rising if document classes are loaded again on the same
-        ' object.
+        ' The index is the number of classes added so far, so it starts again at 1 when
+        ' ResetProject loads the classes anew into empty tables.
         Static mnDocClassIndex As Integer
         Dim newDocClass As DocClassData = New DocClassData(True, oDocumentClass.Name, Me)
         ' Keys are lowercased so lookups ignore case. Add throws ArgumentException if a class
         ' is reported twice or two names differ only by case.
         _docClasses.Add(oDocumentClass.Name.ToLower, newDocClass)
-        mnDocClassIndex += 1
+        mnDocClassIndex = _docClasses.Count
         ' The total is the number of document classes in the capture batch class, not the size
         ' of _docClasses.
         RaiseEvent LoadingDocumentClasses(oDocumentClass.Name, mnDocClassIndex, BatchClassDocumentClasses.Count)
@@ -536,6 +535,8 @@ Public Class BatchMappingSetup
 #Region "XMiner Command Support"
 
     Public Sub ResetProject(ByVal cscProject As CscProject, ByVal bRecover As Boolean)
+        ' The project loaded before is released first.
+        Dispose()
         _cscProject = cscProject
         If Not cscProject Is Nothing Then
 
@@ -612,9 +613,11 @@ Public Class BatchMappingSetup
                 'template file no longer exists!!!
                 _projectIsLoaded = False
             End If
-        Catch
-            ' Any exception clears the file name, so AlreadySynchronized reports False.
+        Catch ex As Exception
+            ' Any exception clears the file name, so AlreadySynchronized reports False, and
+            ' becomes the load error.
             _projectFilename = ""
+            _projectLoadErrors = ex.Message
             _projectIsLoaded = False
         End Try
 
@@ -639,7 +642,8 @@ Public Class BatchMappingSetup
     ''' Nothing, so calls that use it fail on this object.
     ''' </summary>
     Public Sub UnloadProject()
-        _cscProject = Nothing
+        Dispose()
+        _projectIsLoaded = False
         _projectLoadErrors = String.Empty
         _batchMapping = Nothing
 

@@ -968,15 +968,15 @@ Public Partial Class MailroomAdm
     Private Function GetTourmaletQueueName() As String
         Dim sLine As String
         If IO.File.Exists(Kofax.Capture.BatchData.ACApplication.ExePath & "\Mailroom.aex") Then
-            Dim MailroomConfig As TextReader
-            MailroomConfig = New StreamReader(Kofax.Capture.BatchData.ACApplication.ExePath & "\Mailroom.aex")
-            sLine = MailroomConfig.ReadLine
-            While Not sLine Is Nothing
-                If sLine = "[Modules]" Then
-                    Return MailroomConfig.ReadLine
-                End If
+            Using MailroomConfig As TextReader = New StreamReader(Kofax.Capture.BatchData.ACApplication.ExePath & "\Mailroom.aex")
                 sLine = MailroomConfig.ReadLine
-            End While
+                While Not sLine Is Nothing
+                    If sLine = "[Modules]" Then
+                        Return MailroomConfig.ReadLine
+                    End If
+                    sLine = MailroomConfig.ReadLine
+                End While
+            End Using
         End If
         Return Nothing
     End Function

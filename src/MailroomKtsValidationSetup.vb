@@ -118,6 +118,7 @@ Public Class MailroomKtsValidationSetup
                     End If
 
                     ' KTS-18943
+                    sErrorText = ""
                     If Not CheckFormTypeMapping(m_oApp.ActiveBatchClass, sErrorText) Then
                         If Len(sErrorText) > 0 Then
                             oErrors.Add(sErrorText)

@@ -329,12 +329,12 @@ Partial Public Class frmMain2
             Dim newDescription As String = Me.Tree_FolderFields.CellText(nRow, 1)
 
             ' Row 0 of Tree_FC is the batch-field level. Other rows name a folder class in column
-            ' 1, which is lower-cased for the lookup.
+            ' 1. Names are lower-cased for the lookups.
             If Me.Tree_FC.ListIndex = 0 Then
-                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.BatchFieldMappings(newDescription)
+                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.BatchFieldMappings(newDescription.ToLower)
             Else
                 Dim sType As String = Me.Tree_FC.CellText(Me.Tree_FC.ListIndex, 1)
-                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sType.ToLower).FieldMappings(newDescription)
+                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sType.ToLower).FieldMappings(newDescription.ToLower)
             End If
 
             ' If no mapping matches the chosen name, the cell keeps its previous icon.

@@ -239,7 +239,8 @@ Partial Public Class frmMain2
             Return True
 
         Catch ex As Exception
-            ' Every exception becomes a False result, and no message is shown from here.
+            ' Every exception is shown and becomes a False result.
+            MessageBox.Show(ex.Message, MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
 
         Finally
@@ -705,6 +706,8 @@ Partial Public Class frmMain2
                                     AssignClassToFormType(j, formTypeName)
 
                                 Next j
+                                ' The dependent rows are done, so the outer loop goes on after them.
+                                i = Tree_Classes.LastDependent(i)
 
                             End If
 

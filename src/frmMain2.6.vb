@@ -63,7 +63,7 @@ Partial Public Class frmMain2
         Select Case eCurrentStep
             Case eSteps.esClasses
                 btnPrevious.Enabled = False
-                btnNext.Enabled = BatchMappingSetup.ProjectIsLoaded And Tree_DocClasses.ListCount > 1
+                btnNext.Enabled = BatchMappingSetup.ProjectIsLoaded And Tree_DocClasses.ListCount > 0
                 ' The later tabs can be clicked only when Next is allowed. Tab 0 (Classes) is
                 ' never disabled here.
                 AllowTabNavigation(btnNext.Enabled)

@@ -432,7 +432,7 @@ Partial Public Class frmMain2
                 End If
                 ' A plain field seen again overwrites the verification flag, so the flag of the
                 ' last class that defines the field wins.
-                row = Tree_Fields.FindString(0, 0, newEntry)
+                row = Tree_Fields.FindStringExact(0, 0, newEntry)
                 ' CInt of a VB Boolean gives -1 for True and 0 for False. The tag is -1 when a
                 ' verification mode is set and 0 when it is CscNone or -1.
                 Tree_Fields.ItemDataTag(row) = CInt(Not (classfield.VerificationMode = CscVerificationMode.CscNone Or classfield.VerificationMode = -1))

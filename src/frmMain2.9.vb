@@ -31,7 +31,7 @@ Partial Public Class frmMain2
 		Dim columnValue As String = Tree_Fields.CellText(row, 1)
 		Dim oDocClassFieldMapping As ACDocClassFieldMapping = BatchMappingSetup.BatchMapping.GetDocClassFieldMapping(docClass)
 
-		If oDocClassFieldMapping.FieldMappings.ContainsKey(columnValue) Then
+		If oDocClassFieldMapping.FieldMappings.ContainsKey(columnValue.ToLower()) Then
 			If oDocClassFieldMapping.FieldMappings(columnValue.ToLower()).ExistsInAC Then
 				Tree_Fields.CellPicture(row, 1) = picIndexField.Image
 			Else
@@ -408,8 +408,9 @@ Partial Public Class frmMain2
 	End Sub
 
     ''' <summary>
-    ''' Both outcomes clear SyncNeeded and restore the label and button. Only the return value
-    ''' differs, and the click handler closes the form only on True.
+    ''' Both outcomes restore the label and button. Success clears SyncNeeded; a failure sets it,
+    ''' so closing still asks and removes what was created. The click handler closes the form
+    ''' only on True.
     ''' </summary>
     Private Function PrepareSynch() As Boolean
         btnSynch.Enabled = False
@@ -426,7 +427,7 @@ Partial Public Class frmMain2
             btnSynch.Enabled = True
             Return True
         Else
-            BatchMappingSetup.SyncNeeded = False
+            BatchMappingSetup.SyncNeeded = True
 
             lblSynchStat.Text = ""
             prgSynch.Visible = False
@@ -522,7 +523,7 @@ Partial Public Class frmMain2
 			' is disabled.
 			Tree_Classes.AddItem(My.Resources.frmMain2_lng.__Invalid_project_path__)
 			Tree_Classes.MakeColumnOptimal(0)
-			Tree_Classes.ColumnMinWidth(0) = Tree_Classes.ColumnMinWidth(0)
+			Tree_Classes.ColumnMinWidth(0) = Tree_Classes.ColumnWidth(0)
 			Tree_Classes.HorizontalExtent = Tree_Classes.ColumnWidth(0) + Tree_Classes.ColumnWidth(1) + 200
 
             btnNext.Enabled = False
@@ -580,6 +581,7 @@ Partial Public Class frmMain2
                 Dim imageLabel As New Bitmap(5000, 20, Drawing.Imaging.PixelFormat.Format32bppPArgb)
                 Dim g As Graphics = Graphics.FromImage(imageLabel)
                 g.FillRectangle(_brushGradient, New Rectangle(0, 0, 5000, 20))
+                g.Dispose()
                 label.Image = imageLabel
             End If
         Catch ex As Exception

@@ -96,6 +96,7 @@ Partial Public Class frmSetup
         m_bDirty = False
         Dim bOK As Boolean = False
         ' to avoid problems with sharing dlls in the release directory (and their version number conflicts)
+        RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf modMain.CurrentDomain_AssemblyResolve
         AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf modMain.CurrentDomain_AssemblyResolve
         ' Only OK counts as success; Cancel and Abort both return False.
         If (Me.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then bOK = True
@@ -264,6 +265,7 @@ Partial Public Class frmSetup
                 tbSQLConnStr.Text = .ConnectionString
             End If
         End With
+        dlgSql.Dispose()
 
     End Sub
     ' Keys of the statistics settings in the export connector's custom properties.

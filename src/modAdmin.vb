@@ -118,6 +118,7 @@ Module modAdmin
                     oBM = New Bitmap(5000, 20, Imaging.PixelFormat.Format32bppPArgb)
                     oG = Graphics.FromImage(oBM)
                     oG.FillRectangle(BRUSH_GRADIENT, New Rectangle(0, 0, 5000, 20))
+                    oG.Dispose()
                     Label.Image = oBM
                 End If
             End If

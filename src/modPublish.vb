@@ -110,6 +110,7 @@ Module modPublish
                 guid = batchClass.CustomStorageString("TM.GUID")
             Catch ex As Exception
                 ' last used GUID is not available
+                Runtime.InteropServices.Marshal.ReleaseComObject(batchClass)
                 Continue For
             End Try
 
@@ -119,6 +120,7 @@ Module modPublish
 
                 If countEqualBatchClassGuids > 1 Then
                     ' batch class was already found
+                    Runtime.InteropServices.Marshal.ReleaseComObject(batchClass)
                     Return False
                 End If
             End If

@@ -23,6 +23,8 @@ Public Class WizardTests
         Dim steps As New List(Of Object)
         OpenWizard(Sub(wizard)
                        steps.Add(wizard.btnNext.Enabled)
+                       ClickTool(wizard, "Batch Class ...")
+                       steps.Add(wizard.btnNext.Enabled)
                        CreateDocumentClassFor(wizard, "Letter")
                        wizard.btnNext.PerformClick()
                        steps.Add(wizard.UltraTabControl1.ActiveTab.Key)
@@ -30,7 +32,7 @@ Public Class WizardTests
                        wizard.Close()
                    End Sub)
 
-        Assert.Equal({CObj(False), "Fields"}, steps)
+        Assert.Equal({CObj(False), True, "Fields"}, steps)
     End Sub
 
     <Fact>
@@ -46,6 +48,44 @@ Public Class WizardTests
 
         Assert.Equal(0, setup.GetDocClassDataCount())
         Assert.Equal(0, app.ActiveBatchClass.DocumentClasses.Count)
+    End Sub
+
+    <Fact>
+    Public Sub W15_AfterAFailedSynchronizationClosingStillAsksAndDropsWhatWasCreated()
+        Dim failure As List(Of String) = Nothing
+        Dim question As List(Of String) = Nothing
+        Dim setup As BatchMappingSetup = Nothing
+        OpenWizard(Sub(wizard)
+                       CreateDocumentClassFor(wizard, "Let:ter")
+                       setup = wizard.BatchMappingSetup
+                       wizard.UltraTabControl1.Tabs("Synchronize").Selected = True
+                       failure = AnswerNext("OK")
+                       wizard.btnSynch.PerformClick()
+                       question = AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub, Function(project) project.Replace("<Class name=""Letter"">", "<Class name=""Let:ter"">"))
+
+        Assert.Contains("Let:ter", failure(1))
+        Assert.NotEmpty(question)
+        Assert.Equal(0, setup.GetDocClassDataCount())
+    End Sub
+
+    <Fact>
+    Public Sub W5_ASelectedSubclassOfAClassThatBringsItsSubclassesIsCreatedOnce()
+        Dim names As New List(Of String)
+        OpenWizard(Sub(wizard)
+                       ClickRow(wizard.Tree_Classes, wizard.Tree_Classes.FindStringExact(0, 0, "Invoice"))
+                       wizard.Tree_Classes.Selected(wizard.Tree_Classes.FindStringExact(0, 0, "DomesticInvoice")) = True
+                       AnswerNext("Yes")
+                       wizard.btnCreateDocClass.PerformClick()
+                       For i = 0 To wizard.BatchMappingSetup.GetDocClassDataCount() - 1
+                           names.Add(wizard.BatchMappingSetup.GetDocClassData(i).Name)
+                       Next
+                       AnswerNext("Yes")
+                       wizard.Close()
+                   End Sub)
+
+        Assert.Equal({"DomesticInvoice", "ForeignInvoice", "Invoice"}, names)
     End Sub
 
     <Fact>
