@@ -57,7 +57,7 @@ Public Class BatchMappingSetup
     Private Sub m_oACBatchMapping_ACDocumentClassForSetup(ByVal oDocumentClass As IDocumentClass) Handles _batchMapping.ACDocumentClassForSetup
         ' The index is the number of classes added so far, so it starts again at 1 when
         ' ResetProject loads the classes anew into empty tables.
-        Static mnDocClassIndex As Integer
+        Dim mnDocClassIndex As Integer
         Dim newDocClass As DocClassData = New DocClassData(True, oDocumentClass.Name, Me)
         ' Keys are lowercased so lookups ignore case. Add throws ArgumentException if a class
         ' is reported twice or two names differ only by case.

@@ -456,16 +456,6 @@ Namespace Kofax.Memphis.TreeGrid
             Next
             Return -1
         End Function
-
-        ''' <summary>An exact match from start if there is one, else the first row whose text starts with text (ignoring case).</summary>
-        Public Function FindString(start As Integer, col As Integer, text As String) As Integer
-            Dim exact = FindStringExact(start, col, text)
-            If exact >= 0 Then Return exact
-            For i = Math.Max(0, start) To _rows.Count - 1
-                If CellText(i, col).StartsWith(If(text, ""), StringComparison.OrdinalIgnoreCase) Then Return i
-            Next
-            Return -1
-        End Function
 #End Region
 
 #Region "Per-row data and cells"
