@@ -150,12 +150,12 @@ Partial Public Class frmMain2
         ' Both cells are read before column 1 is cleared below. After that the form type name can
         ' no longer be taken from the row.
         Dim formTypeName As String = Tree_Classes.CellText(index, 1)
-        Dim docClassName As String = Tree_Classes.CellText(index, 0)
+        Dim className As String = Tree_Classes.CellText(index, 0)
 
         Dim dc As DocClassData = BatchMappingSetup.GetDocClassDataByFormTypeName(formTypeName)
         ' When no document class owns the form type name, only the row appearance is reset.
         If dc IsNot Nothing Then
-            dc.RemoveClassFromMapping(formTypeName, docClassName)
+            dc.RemoveClassFromMapping(formTypeName, className)
         End If
 
         Tree_Classes.CellText(index, 1) = ""
@@ -230,15 +230,15 @@ Partial Public Class frmMain2
 
     Private Sub AssignClassesToFormType(Optional ByVal specificIndex As Integer = -1)
 
-        Dim buffer As String
+        Dim formTypeName As String
 
         ' first check if any of the "dependent" nodes are selected.
 
         If specificIndex = -1 Then
-            ' buffer holds the target form type name used for every selected class.
-            buffer = Tree_DocClasses.CellText(Tree_DocClasses.ListIndex, 0)
+            ' formTypeName is the target form type for every selected class.
+            formTypeName = Tree_DocClasses.CellText(Tree_DocClasses.ListIndex, 0)
         Else
-            buffer = Tree_DocClasses.CellText(specificIndex, 0)
+            formTypeName = Tree_DocClasses.CellText(specificIndex, 0)
 
         End If
 
@@ -262,7 +262,7 @@ Partial Public Class frmMain2
 
             ' The row is assigned before the question, so answering No still assigns it. Selected
             ' dependents are then reached by the loop itself.
-            AssignClassToFormType(i, buffer)
+            AssignClassToFormType(i, formTypeName)
 
             ' 1. check for dependents.
             If Tree_Classes.DependentCount(i, 1) > 0 Then
@@ -272,7 +272,7 @@ Partial Public Class frmMain2
                     MessageBoxButtons.YesNo, MessageBoxIcon.Question) = _
                 DialogResult.Yes Then
 
-                    RecursiveAssignFormType(i, buffer)
+                    RecursiveAssignFormType(i, formTypeName)
 
                 End If
 
@@ -374,9 +374,7 @@ Partial Public Class frmMain2
         End If
 
         ' The default "0" is FormWindowState.Normal.
-        Dim ws As FormWindowState = CType(CType(RegistryAccessor.Instance.GetValue("SOFTWARE\Kofax\Transformation\4.0\Synchronization", "WindowState", "0"), Integer), FormWindowState)
-
-        Me.WindowState = ws
+        Me.WindowState = CType(CType(RegistryAccessor.Instance.GetValue("SOFTWARE\Kofax\Transformation\4.0\Synchronization", "WindowState", "0"), Integer), FormWindowState)
 
     End Sub
     Private Sub SetUserSettings()
@@ -396,7 +394,7 @@ Partial Public Class frmMain2
 
     Private Sub UpdateAllData()
 
-        Dim key As Integer
+        Dim itemIndex As Integer
         Dim dc As DocClassData
         Dim ft As FormTypeData
         Tree_DocClasses.Clear()
@@ -407,15 +405,15 @@ Partial Public Class frmMain2
 
             ' AddItem returns the new row index. Each form type is added right after its document
             ' class and set to level 1, which gives the tree its structure.
-            key = Tree_DocClasses.AddItem(dc.Name)
-            Tree_DocClasses.ItemPicture(key) = picDocClass.Image
+            itemIndex = Tree_DocClasses.AddItem(dc.Name)
+            Tree_DocClasses.ItemPicture(itemIndex) = picDocClass.Image
 
             For fIndex As Integer = 0 To dc.GetFormTypeDataCount - 1
                 ft = dc.GetFormTypeData(fIndex)
 
-                key = Tree_DocClasses.AddItem(ft.Name)
-                Tree_DocClasses.ItemLevel(key) = 1
-                Tree_DocClasses.ItemPicture(key) = picFormType.Image
+                itemIndex = Tree_DocClasses.AddItem(ft.Name)
+                Tree_DocClasses.ItemLevel(itemIndex) = 1
+                Tree_DocClasses.ItemPicture(itemIndex) = picFormType.Image
 
                 Dim mappings As SortedList(Of String, ACResultMapping) = ft.ResultMappings
                 For indexClasses As Integer = 0 To mappings.Count - 1

@@ -22,12 +22,10 @@ Partial Public Class frmMain2
         Dim cls As CscClass
         Dim fld As CscFieldDef
         Dim fldName As String
-        Dim Mp As ACFieldMapping
+        Dim fieldMapping As ACFieldMapping
         Dim docData As DocClassData
         Dim formData As FormTypeData
         Dim rm As ACResultMapping
-        Dim rmKey As String
-        Dim rmValue As ACResultMapping
 
         prj = BatchMappingSetup.Project
 
@@ -39,9 +37,7 @@ Partial Public Class frmMain2
                 formData = docData.GetFormTypeData(j)
                 ' iterate over resultMappings items
                 For Each rmKvp As KeyValuePair(Of String, ACResultMapping) In formData.ResultMappings
-                    rmKey = rmKvp.Key
-                    rmValue = rmKvp.Value
-                    rm = rmValue
+                    rm = rmKvp.Value
                     itemClassName = rm.ExtractionClass
                     ' Result mappings name their class by extraction class name. A name not found
                     ' in the project yields Nothing and the whole mapping is skipped.
@@ -54,12 +50,12 @@ Partial Public Class frmMain2
                             fldName = fld.Name
                             ' The mapping is looked up by the project field's name, so only fields
                             ' present in both the class and the mapping are touched.
-                            Mp = rm.FieldMapping(fldName)
-                            If Mp IsNot Nothing Then
+                            fieldMapping = rm.FieldMapping(fldName)
+                            If fieldMapping IsNot Nothing Then
                                 ' Unknown is treated like None: neither switches verification on.
                                 If fld.VerificationMode <> CscVerificationMode.csVrMethodNone AndAlso _
                                         fld.VerificationMode <> CscVerificationMode.csVrMethodUnknown Then
-                                    Mp.Verify = True
+                                    fieldMapping.Verify = True
                                 End If
                             End If
                         Next ' class fields
@@ -78,12 +74,12 @@ Partial Public Class frmMain2
                 ' A level with no project folder is skipped.
                 Dim targetFolderCls = prj.FolderByLevel(folderData.FolderMapping.AssignedFolderLevel)
                 If targetFolderCls IsNot Nothing Then
-                    For Each fldFld As CscFolderFieldDef In targetFolderCls.FolderFields
-                        fldName = fldFld.Name
+                    For Each folderField As CscFolderFieldDef In targetFolderCls.FolderFields
+                        fldName = folderField.Name
                         Dim fldMapping = folderData.FolderMapping.FieldMapping(fldName)
                         If fldMapping IsNot Nothing Then
-                            If fldFld.VerificationMode <> CscVerificationMode.csVrMethodNone AndAlso _
-                                            fldFld.VerificationMode <> CscVerificationMode.csVrMethodUnknown Then
+                            If folderField.VerificationMode <> CscVerificationMode.csVrMethodNone AndAlso _
+                                            folderField.VerificationMode <> CscVerificationMode.csVrMethodUnknown Then
                                 fldMapping.Verify = True
                             End If
                         End If
@@ -122,7 +118,7 @@ Partial Public Class frmMain2
             '.. add sub classes 
             InsertSubClasses(BatchMappingSetup.Project.BaseClasses, 1)
 
-            Tree_Classes.ColumnMinWidth(CType(0, Short)) = Tree_Classes.ColumnMinWidth(CType(0, Short))
+            Tree_Classes.ColumnMinWidth(0) = Tree_Classes.ColumnMinWidth(0)
             ' The scroll extent covers both columns plus 200 units of slack. For example, widths
             ' of 300 and 150 give 650.
             Tree_Classes.HorizontalExtent = Tree_Classes.ColumnWidth(0) + Tree_Classes.ColumnWidth(1) + 200
@@ -279,8 +275,8 @@ Partial Public Class frmMain2
         Else ' docclass is selected
 
             'highlight related classes
-            Dim DocClassData As DocClassData = BatchMappingSetup.GetDocClassData(Tree_DocClasses.CellText(selIndex, 0))
-            HighlightClasses(DocClassData)
+            Dim docClassData As DocClassData = BatchMappingSetup.GetDocClassData(Tree_DocClasses.CellText(selIndex, 0))
+            HighlightClasses(docClassData)
 
         End If
 
@@ -289,9 +285,9 @@ Partial Public Class frmMain2
     ''' Highlight classes
     Private Sub HighlightClasses(ByVal docClassData As DocClassData)
 
-        Dim className As String
+        Dim formTypeName As String
         ' RGB packs red + green*256 + blue*65536, so this yellow is 255 + 65280 + 8388608 =
-        ' 8453887.
+        ' 8454143.
         Dim rgbYellow = RGB(255, 255, 128)
         Dim rgbWhite = RGB(255, 255, 255)
 
@@ -300,8 +296,8 @@ Partial Public Class frmMain2
         ' highlights never linger.
         For i As Integer = 1 To Tree_Classes.ListCount - 1
 
-            className = Tree_Classes.CellText(i, 1)
-            If docClassData.FormTypeDataExists(className) Then
+            formTypeName = Tree_Classes.CellText(i, 1)
+            If docClassData.FormTypeDataExists(formTypeName) Then
                 Tree_Classes.CellBackColor(i, 0) = rgbYellow
                 Tree_Classes.CellBackColor(i, 1) = rgbYellow
             Else
@@ -623,7 +619,7 @@ Partial Public Class frmMain2
         ' minimum width is column width of column heading
 
         'init
-        Tree_DocClasses.MakeColumnOptimal((CType(0, Short)))
+        Tree_DocClasses.MakeColumnOptimal(0)
 
     End Sub
 
@@ -719,7 +715,7 @@ Partial Public Class frmMain2
         'try to set focus to new docClass
         If bDocClassCreated Then
 
-            Tree_DocClasses.MakeColumnOptimal((CType(0, Short)))
+            Tree_DocClasses.MakeColumnOptimal(0)
 
             UpdateTools(eSteps.esClasses)
         End If
@@ -835,7 +831,7 @@ Partial Public Class frmMain2
 
         If bFormTypeCreated Then
 
-            Tree_DocClasses.MakeColumnOptimal((CType(0, Short)))
+            Tree_DocClasses.MakeColumnOptimal(0)
 
             UpdateTools(eSteps.esClasses)
         End If

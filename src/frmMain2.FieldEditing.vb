@@ -18,10 +18,6 @@ Imports lng = SyncTool.My.Resources.frmMain2_lng
 Partial Public Class frmMain2
     Inherits System.Windows.Forms.Form
 
-#Region "Member variables"
-
-#End Region
-
 
 #Region "Tree_FolderFields Events"
 
@@ -98,17 +94,17 @@ Partial Public Class frmMain2
 
                             Tree_FolderFields.CellText(e.index, 1) = newString
 
-                            ' The batch field name comes from column 0 of the selected row
+                            ' The project folder field name comes from column 0 of the selected row
                             ' (ListIndex), not from e.index. This relies on the edited row being
                             ' the selected one.
-                            Dim batchFieldName As String = _
+                            Dim sExtractionFieldName As String = _
                                 Tree_FolderFields.CellText(Tree_FolderFields.ListIndex, 0)
 
-                            BatchMappingSetup.BatchMapping.AssignField(batchFieldName, newString)
+                            BatchMappingSetup.BatchMapping.AssignField(sExtractionFieldName, newString)
 
                             ' A new assignment always starts with the display-field flag off.
                             ' Verify is taken from the row's ItemDataTag.
-                            With BatchMappingSetup.BatchMapping.BatchFieldMapping(batchFieldName)
+                            With BatchMappingSetup.BatchMapping.BatchFieldMapping(sExtractionFieldName)
                                 .UseAsDisplayField = False
                                 .Verify = CType(Tree_FolderFields.ItemDataTag(e.index), Boolean)
                                 Tree_FolderFields.CellPicture(e.index, 2) = picUnchecked.Image
@@ -116,7 +112,7 @@ Partial Public Class frmMain2
 
                         End If
 
-                    Else  ' Worksheet 
+                    Else
 
                         Dim sFolderClass As String = BatchMappingSetup.BatchMapping.AssignedACFolderClass(Tree_FC.ListIndex)
 
@@ -159,10 +155,10 @@ Partial Public Class frmMain2
 
                                 Tree_FolderFields.CellText(e.index, 1) = newString
 
-                                Dim sDocClassFieldName As String = _
+                                Dim sExtractionFieldName As String = _
                                     Tree_FolderFields.CellText(Tree_FolderFields.ListIndex, 0)
 
-                                With oFolderClassData.AssignField(sDocClassFieldName, newString)
+                                With oFolderClassData.AssignField(sExtractionFieldName, newString)
                                     .Verify = CType(Tree_FolderFields.ItemDataTag(e.index), Boolean)
                                     .UseAsDisplayField = False
                                     Tree_FolderFields.CellPicture(e.index, 2) = picUnchecked.Image
@@ -219,13 +215,13 @@ Partial Public Class frmMain2
                                 End If
                             End With
                         Else
-                            Dim sWSName As String
+                            Dim sFolderClassName As String
                             Dim sFieldname As String
                             With BatchMappingSetup.BatchMapping
-                                sWSName = Tree_FC.CellText(Tree_FC.ListIndex, 1)
+                                sFolderClassName = Tree_FC.CellText(Tree_FC.ListIndex, 1)
 
                                 Dim oFolderClassData As FolderClassData = _
-                                BatchMappingSetup.GetFolderClassData(sWSName.ToLower)
+                                BatchMappingSetup.GetFolderClassData(sFolderClassName.ToLower)
 
                                 sFieldname = Tree_FolderFields.CellText(e.index, 1)
 
@@ -260,10 +256,10 @@ Partial Public Class frmMain2
             sList = GetBatchFieldsString(CType(ACBatchMapping.CSSDelimiter212, String))
 
         Else
-            Dim sWSName As String = BatchMappingSetup.BatchMapping.AssignedACFolderClass(Tree_FC.ListIndex)
-            If Len(sWSName) > 0 Then
+            Dim sFolderClassName As String = BatchMappingSetup.BatchMapping.AssignedACFolderClass(Tree_FC.ListIndex)
+            If Len(sFolderClassName) > 0 Then
                 Dim oFolderClassData As FolderClassData = _
-                BatchMappingSetup.GetFolderClassData(sWSName.ToLower)
+                BatchMappingSetup.GetFolderClassData(sFolderClassName.ToLower)
 
                 sList = GetFolderFieldsString(oFolderClassData, CType(ACBatchMapping.CSSDelimiter212, String))
             End If
@@ -344,7 +340,7 @@ Partial Public Class frmMain2
                 ' In this file ItemData 0 marks a plain field row, 1 a table row and 2 a column
                 ' row, matching the FieldType cast used in StartEdit_Tree_Fields. Only plain field
                 ' rows toggle the display-field flag.
-                If Tree_Fields.ItemData(e.index) = 0 Then
+                If Tree_Fields.ItemData(e.index) = FieldType.eftField Then
                     Dim sDocClassName As String = Tree_DC.CellText(Tree_DC.ListIndex, 0)
 
                     Dim oDocClassMapping As ACDocClassFieldMapping = _
@@ -543,7 +539,7 @@ Partial Public Class frmMain2
                 Dim oTableMapping As ACTableMapping
                 Dim sTableName As String
                 Dim nParentIndex As Integer
-                Dim sDocClassFieldName As String
+                Dim sExtractionFieldName As String
 
                 If newString = lng.__none__ Then
                     ' SyncNeeded is set before the type branches because every none branch exits
@@ -551,7 +547,7 @@ Partial Public Class frmMain2
                     BatchMappingSetup.SyncNeeded = True
                     oDocClassData = BatchMappingSetup.GetDocClassData(sDocClassName)
 
-                    If CInt(eFieldType) = 0 Then
+                    If eFieldType = FieldType.eftField Then
                         oDocClassData.UnAssignField(OldCellText)
                         Tree_Fields.CellPicture(e.index, 1) = Nothing
                         Tree_Fields.CellText(e.index, 1) = newString
@@ -568,7 +564,7 @@ Partial Public Class frmMain2
 
                         'Reset the columns of this table
                         For i As Integer = 0 To Tree_Fields.ListCount - 1
-                            If Tree_Fields.ItemData(i) = 2 _
+                            If Tree_Fields.ItemData(i) = FieldType.eftColumn _
                             And Tree_Fields.ItemLevel(i) = 1 _
                             And Tree_Fields.ParentItem(i) = e.index Then
                                 Tree_Fields.CellText(i, 1) = lng.__none__
@@ -606,7 +602,7 @@ Partial Public Class frmMain2
                             For i As Integer = 0 To Tree_Fields.ListCount - 1
                                 ' Another field row holding the same target is reset and
                                 ' unassigned, so that one extraction field maps to one field only.
-                                If Tree_Fields.ItemData(i) = 0 _
+                                If Tree_Fields.ItemData(i) = FieldType.eftField _
                                 AndAlso (Tree_Fields.CellText(i, 1) = newString And e.index <> i) Then
                                     'Set the fields in other rows to none, to avoid 2(or more) fields
                                     'are connected to the same field
@@ -628,9 +624,9 @@ Partial Public Class frmMain2
 
                             Tree_Fields.CellText(e.index, 1) = newString
 
-                            sDocClassFieldName = Tree_Fields.CellText(Tree_Fields.ListIndex, 0)
+                            sExtractionFieldName = Tree_Fields.CellText(Tree_Fields.ListIndex, 0)
 
-                            With oDocClassData.AssignField(sDocClassFieldName, newString)
+                            With oDocClassData.AssignField(sExtractionFieldName, newString)
                                 .Verify = CType(Tree_Fields.ItemDataTag(e.index), Boolean)
                                 .UseAsDisplayField = False
                                 Tree_Fields.CellPicture(e.index, 2) = picUnchecked.Image
@@ -642,7 +638,7 @@ Partial Public Class frmMain2
 
                         Case FieldType.eftTable
                             For i As Integer = 0 To Tree_Fields.ListCount - 1
-                                If Tree_Fields.ItemData(i) = 1 _
+                                If Tree_Fields.ItemData(i) = FieldType.eftTable _
                                 AndAlso (Tree_Fields.CellText(i, 1) = newString And e.index <> i) Then
                                     'Set the table in the other row and its columns to none
                                     Tree_Fields.CellText(i, 1) = lng.__none__
@@ -669,10 +665,10 @@ Partial Public Class frmMain2
                                 oDocClassData.UnAssignTable(OldCellText)
                             End If
 
-                            sDocClassFieldName = Tree_Fields.CellText(Tree_Fields.ListIndex, 0)
+                            sExtractionFieldName = Tree_Fields.CellText(Tree_Fields.ListIndex, 0)
 
                             Dim oTableFieldMapping As ACFieldMapping = _
-                            oDocClassData.AssignTable(sDocClassFieldName, newString)
+                            oDocClassData.AssignTable(sExtractionFieldName, newString)
 
                             Tree_Fields.CellText(e.index, 1) = newString
 
@@ -698,7 +694,7 @@ Partial Public Class frmMain2
                             For i As Integer = 0 To Tree_Fields.ListCount - 1
                                 ' Only sibling columns under the same parent table are reset.
                                 ' Columns of other tables may share the name.
-                                If Tree_Fields.ItemData(i) = 2 _
+                                If Tree_Fields.ItemData(i) = FieldType.eftColumn _
                                 And Tree_Fields.ItemLevel(i) = 1 _
                                 And Tree_Fields.ParentItem(i) = nParentIndex _
                                 AndAlso (Tree_Fields.CellText(i, 1) = newString And e.index <> i) Then
@@ -738,8 +734,8 @@ Partial Public Class frmMain2
                                 ' AssignColumn call.
                                 For nColumn = 0 To oTableModel.ModelColumns.Count - 1
                                     oModelColumn = oTableModel.ModelColumns.ItemByIndex(nColumn)
-                                    If BatchMappingSetup.GetGlobalColName(CInt(oModelColumn.GlobalColumnID)) = Tree_Fields.CellText(e.index, 0) Then
-                                        oTableField.GetTableMapping().AssignColumn(CInt(oModelColumn.GlobalColumnID), newString)
+                                    If BatchMappingSetup.GetGlobalColName(oModelColumn.GlobalColumnID) = Tree_Fields.CellText(e.index, 0) Then
+                                        oTableField.GetTableMapping().AssignColumn(oModelColumn.GlobalColumnID, newString)
                                     End If
                                 Next
                             End If
@@ -767,10 +763,10 @@ Partial Public Class frmMain2
         Dim sDisplayText As String = ""
         Dim sClassName As String
 
-        If Tree_DC.ItemData(nIndex) = 1 Then
+        If Tree_DC.ItemData(nIndex) = ACObjectType.ACDocClass Then
             sClassName = Tree_DC.CellText(nIndex, 0)
             sDisplayText = BatchMappingSetup.GetDocClassData(sClassName).DisplayFieldText
-        ElseIf Tree_DC.ItemData(nIndex) = 2 Then
+        ElseIf Tree_DC.ItemData(nIndex) = ACObjectType.ACFolderClass Then
             sClassName = Tree_DC.CellText(nIndex, 0)
             ' Folder class data is keyed by the lower-cased name, while document class data is
             ' looked up by the name as shown.

@@ -21,10 +21,7 @@ Partial Public Class frmMain2
   Inherits Form
 
 
-#Region "ComponentDesigner"
-#End Region
-
-#Region "Folder Class Fields"
+#Region "Icons"
   ''' <summary>
   ''' The tree grid takes OLE pictures, so each icon is converted from its PictureBox image once, on
   ''' first use, and cached for the life of the form.
@@ -179,9 +176,9 @@ Partial Public Class frmMain2
   ''' </summary>
   Private Sub Fill_Tree_FolderFields()
     Dim newRow As Integer
-    Dim colinfo As ACFolderFieldMapping
+    Dim fieldMapping As ACFolderFieldMapping
     Dim assignedClass As String
-    Dim fieldData As FolderClassData
+    Dim folderData As FolderClassData
     Dim folderField As CscFolderFieldDef
     Dim assignEnable As Boolean
     Dim hasFields As Boolean
@@ -207,9 +204,9 @@ Partial Public Class frmMain2
         newRow = Tree_FolderFields.AddItem(folderField.Name)
         SetItemPictureIDispatch(Tree_FolderFields, newRow, IconIndexField)
 
-        colinfo = BatchMappingSetup.BatchMapping.BatchFieldMapping(folderField.Name)
-        Tree_FolderFields.ItemDataTag(newRow) = CInt(Not (folderField.VerificationMode = CscVerificationMode.CscNone Or folderField.VerificationMode = -1))
-        If colinfo Is Nothing Then
+        fieldMapping = BatchMappingSetup.BatchMapping.BatchFieldMapping(folderField.Name)
+        Tree_FolderFields.ItemDataTag(newRow) = CInt(Not (folderField.VerificationMode = CscVerificationMode.CscNone Or folderField.VerificationMode = CscVerificationMode.csVrMethodUnknown))
+        If fieldMapping Is Nothing Then
           ' "No index fields available" means nothing at all is mapped. "None" means other fields
           ' are mapped but not this one.
           If BatchMappingSetup.BatchMapping.GetBatchFieldCount = 0 Then
@@ -221,13 +218,13 @@ Partial Public Class frmMain2
           ' only a mapped field can be a display field.
           SetCellPictureIDispatch(Tree_FolderFields, 2, newRow, IconUncheckedDeactivated)
         Else
-          Tree_FolderFields.CellText(newRow, 1) = colinfo.ACFolderFieldName
-          If colinfo.ExistsInAC Then
+          Tree_FolderFields.CellText(newRow, 1) = fieldMapping.ACFolderFieldName
+          If fieldMapping.ExistsInAC Then
             SetCellPictureIDispatch(Tree_FolderFields, 1, newRow, IconIndexField)
           Else
             SetCellPictureIDispatch(Tree_FolderFields, 1, newRow, IconIndexFieldNew)
           End If
-          If Not colinfo.UseAsDisplayField Then
+          If Not fieldMapping.UseAsDisplayField Then
             SetCellPictureIDispatch(Tree_FolderFields, 2, newRow, IconUnchecked)
           Else
             SetCellPictureIDispatch(Tree_FolderFields, 2, newRow, IconChecked)
@@ -237,12 +234,12 @@ Partial Public Class frmMain2
 
     Else
       assignedClass = BatchMappingSetup.BatchMapping.AssignedACFolderClass(Tree_FC.ListIndex)
-      fieldData = Nothing
-      ' Len of Nothing is 0 in VB, so an unassigned class (Nothing or empty) leaves fieldData as
+      folderData = Nothing
+      ' Len of Nothing is 0 in VB, so an unassigned class (Nothing or empty) leaves folderData as
       ' Nothing and every row shows "folder not mapped".
       If Len(assignedClass) > 0 Then
         ' Folder class data is looked up by lower-case name.
-        fieldData = BatchMappingSetup.GetFolderClassData(assignedClass.ToLower)
+        folderData = BatchMappingSetup.GetFolderClassData(assignedClass.ToLower)
         hasFields = True
       End If
 
@@ -251,33 +248,33 @@ Partial Public Class frmMain2
         If Not folderField.Derived Then
           newRow = Tree_FolderFields.AddItem(folderField.Name)
           SetItemPictureIDispatch(Tree_FolderFields, newRow, IconIndexField)
-          If fieldData Is Nothing Then
+          If folderData Is Nothing Then
             Tree_FolderFields.CellText(newRow, 1) = lng.__Folder_not_mapped__
             SetCellPictureIDispatch(Tree_FolderFields, 2, newRow, IconUncheckedDeactivated)
           Else
-            colinfo = fieldData.FolderMapping.GetFieldMappingByXFolderField(folderField.Name)
-            If colinfo Is Nothing Then
-              If fieldData.FolderMapping.FieldMappings.Count = 0 Then
+            fieldMapping = folderData.FolderMapping.GetFieldMappingByXFolderField(folderField.Name)
+            If fieldMapping Is Nothing Then
+              If folderData.FolderMapping.FieldMappings.Count = 0 Then
                 Tree_FolderFields.CellText(newRow, 1) = lng.__No_Index_Fields_available__
               Else
                 Tree_FolderFields.CellText(newRow, 1) = lng.__none__
               End If
               SetCellPictureIDispatch(Tree_FolderFields, 2, newRow, IconUncheckedDeactivated)
             Else
-              Tree_FolderFields.CellText(newRow, 1) = colinfo.ACFolderFieldName
-              If colinfo.ExistsInAC Then
+              Tree_FolderFields.CellText(newRow, 1) = fieldMapping.ACFolderFieldName
+              If fieldMapping.ExistsInAC Then
                 SetCellPictureIDispatch(Tree_FolderFields, 1, newRow, IconIndexField)
               Else
                 SetCellPictureIDispatch(Tree_FolderFields, 1, newRow, IconIndexFieldNew)
               End If
-              If Not colinfo.UseAsDisplayField Then
+              If Not fieldMapping.UseAsDisplayField Then
                 SetCellPictureIDispatch(Tree_FolderFields, 2, newRow, IconUnchecked)
               Else
                 SetCellPictureIDispatch(Tree_FolderFields, 2, newRow, IconChecked)
               End If
 
             End If
-            Tree_FolderFields.ItemDataTag(newRow) = CInt(Not (folderField.VerificationMode = CscVerificationMode.CscNone Or folderField.VerificationMode = -1))
+            Tree_FolderFields.ItemDataTag(newRow) = CInt(Not (folderField.VerificationMode = CscVerificationMode.CscNone Or folderField.VerificationMode = CscVerificationMode.csVrMethodUnknown))
           End If
         End If
       Next i
@@ -324,7 +321,7 @@ Partial Public Class frmMain2
     Dim row As Integer
     Dim classdef As CscClass
     Dim classfield As CscFieldDef
-    Dim fields As SortedList(Of String, ACResultMapping)
+    Dim resultMappings As SortedList(Of String, ACResultMapping)
     Dim fieldmap As ACFieldMapping
     Dim hasClasses As Boolean
     Dim newEntry As String
@@ -332,9 +329,8 @@ Partial Public Class frmMain2
     Dim mapping As ACTableMapping
     Dim tblmodel As CscTableModel
     Dim tblcol As CscModelColumn
-    Dim gcolid As Integer
     Dim docClassName As String
-    Dim docclassdata As ACDocClassFieldMapping
+    Dim docClassFieldMapping As ACDocClassFieldMapping
     Dim classData As DocClassData
     Dim addedFields As List(Of String)
     Dim addedFieldNames As String = ""
@@ -344,7 +340,7 @@ Partial Public Class frmMain2
     Tree_Fields.Clear()
 
     docClassName = Tree_DC.CellText(Tree_DC.ListIndex, 0)
-    docclassdata = Me.BatchMappingSetup.BatchMapping.GetDocClassFieldMapping(docClassName)
+    docClassFieldMapping = Me.BatchMappingSetup.BatchMapping.GetDocClassFieldMapping(docClassName)
 
     hasClasses = DocClassHasClasses(docClassName)
 
@@ -354,8 +350,8 @@ Partial Public Class frmMain2
       row = Tree_Fields.AddItem(lng.Classification_Result)
       SetItemPictureIDispatch(Tree_Fields, row, IconSpecialField)
       Tree_Fields.MakeColumnOptimal(0)
-      If Len(docclassdata.ClsResultField) = 0 Then
-        If docclassdata.FieldMappings.Count = 0 Then
+      If Len(docClassFieldMapping.ClsResultField) = 0 Then
+        If docClassFieldMapping.FieldMappings.Count = 0 Then
           Tree_Fields.CellText(row, 1) = lng.__No_Index_Fields_available__
         Else
           Tree_Fields.CellText(row, 1) = lng.__none__
@@ -364,7 +360,7 @@ Partial Public Class frmMain2
       Else
         ' The mapping dictionary is keyed by lower-case field name, so the stored result field
         ' name is lowered before lookup.
-        fieldmap = docclassdata.FieldMappings.Item(docclassdata.ClsResultField.ToLower)
+        fieldmap = docClassFieldMapping.FieldMappings.Item(docClassFieldMapping.ClsResultField.ToLower)
 
         Tree_Fields.CellText(row, 1) = fieldmap.ACFieldName
         If fieldmap.ExistsInAC Then
@@ -378,7 +374,7 @@ Partial Public Class frmMain2
           SetCellPictureIDispatch(Tree_Fields, 2, row, IconChecked)
         End If
       End If
-      Tree_Fields.ItemData(row) = 0
+      Tree_Fields.ItemData(row) = FieldType.eftField
     End If
 
 
@@ -387,9 +383,9 @@ Partial Public Class frmMain2
     ' Form types and their result mappings are walked in stored order, and that order decides
     ' which class defines a duplicate field first.
     For iType As Integer = 0 To classData.GetFormTypeDataCount - 1
-      fields = classData.GetFormTypeData(iType).ResultMappings
-      For i As Integer = 0 To fields.Count - 1
-        resultMapping = fields.Values.Item(i)
+      resultMappings = classData.GetFormTypeData(iType).ResultMappings
+      For i As Integer = 0 To resultMappings.Count - 1
+        resultMapping = resultMappings.Values.Item(i)
 
         classdef = Me.BatchMappingSetup.Project.ClassByName(resultMapping.ExtractionClass)
         ' Result mappings whose extraction class is not in the project are skipped silently.
@@ -422,11 +418,11 @@ Partial Public Class frmMain2
               ElseIf classfield.FieldType = CscExtractionFieldType.CscField Then
 
 
-                Dim isTable As String
+                Dim existingTableModel As String
                 row = Tree_Fields.FindStringExact(0, 0, classfield.Name)
                 If row > -1 Then
-                  isTable = Tree_Fields.ItemDataString(row)
-                  If isTable IsNot Nothing Then
+                  existingTableModel = Tree_Fields.ItemDataString(row)
+                  If existingTableModel IsNot Nothing Then
                     MessageBox.Show(String.Format(lng.ErrorFieldAlreadyDefinedAsTableField, classfield.Name, classdef.Name), MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                   End If
                 End If
@@ -434,8 +430,8 @@ Partial Public Class frmMain2
                 ' last class that defines the field wins.
                 row = Tree_Fields.FindStringExact(0, 0, newEntry)
                 ' CInt of a VB Boolean gives -1 for True and 0 for False. The tag is -1 when a
-                ' verification mode is set and 0 when it is CscNone or -1.
-                Tree_Fields.ItemDataTag(row) = CInt(Not (classfield.VerificationMode = CscVerificationMode.CscNone Or classfield.VerificationMode = -1))
+                ' verification mode is set and 0 when it is CscNone or csVrMethodUnknown.
+                Tree_Fields.ItemDataTag(row) = CInt(Not (classfield.VerificationMode = CscVerificationMode.CscNone Or classfield.VerificationMode = CscVerificationMode.csVrMethodUnknown))
               End If
               Continue For
 
@@ -464,7 +460,7 @@ Partial Public Class frmMain2
                 If fieldmap Is Nothing Then
                   ' Table rows and columns compare against the table field count, not the plain
                   ' field count, when choosing between the two placeholder texts.
-                  If docclassdata.GetTableFieldCount = 0 Then
+                  If docClassFieldMapping.GetTableFieldCount = 0 Then
                     Tree_Fields.CellText(row, 1) = lng.__No_Table_Fields_available__
                   Else
                     Tree_Fields.CellText(row, 1) = lng.__none__
@@ -480,7 +476,7 @@ Partial Public Class frmMain2
                 End If
                 ' ItemData marks the row kind for later handlers: 0 is a plain field or the
                 ' classification result, 1 is a table, and 2 is a table column.
-                Tree_Fields.ItemData(row) = 1
+                Tree_Fields.ItemData(row) = FieldType.eftTable
 
 
                 ' Column rows are added only when the table model still exists in the project.
@@ -503,8 +499,7 @@ Partial Public Class frmMain2
                   End If
                   For iModelColumn As Integer = 0 To tblmodel.ModelColumns.Count() - 1
                     tblcol = tblmodel.ModelColumns.ItemByIndex(iModelColumn)
-                    gcolid = tblcol.GlobalColumnID
-                    newEntry = Me.BatchMappingSetup.GetGlobalColName(gcolid)
+                    newEntry = Me.BatchMappingSetup.GetGlobalColName(tblcol.GlobalColumnID)
                     row = Tree_Fields.AddItem(newEntry)
                     ' Level 1 nests the column under the table row above it, so columns must be
                     ' added straight after their table row.
@@ -514,7 +509,7 @@ Partial Public Class frmMain2
                     If mapping IsNot Nothing Then
                       colinfo = mapping.GetColumnFieldByGlobalColumnID(tblcol.GlobalColumnID)
                       If colinfo Is Nothing Then
-                        If docclassdata.GetTableFieldCount = 0 Then
+                        If docClassFieldMapping.GetTableFieldCount = 0 Then
                           Tree_Fields.CellText(row, 1) = lng.__No_Table_Fields_available__
                         Else
                           Tree_Fields.CellText(row, 1) = lng.__none__
@@ -529,13 +524,13 @@ Partial Public Class frmMain2
                         End If
                       End If
                     Else
-                      If docclassdata.GetTableFieldCount = 0 Then
+                      If docClassFieldMapping.GetTableFieldCount = 0 Then
                         Tree_Fields.CellText(row, 1) = lng.__No_Table_Fields_available__
                       Else
                         Tree_Fields.CellText(row, 1) = lng.__none__
                       End If
                     End If
-                    Tree_Fields.ItemData(row) = 2
+                    Tree_Fields.ItemData(row) = FieldType.eftColumn
                   Next iModelColumn
                 End If
               Else
@@ -544,10 +539,10 @@ Partial Public Class frmMain2
                 SetItemPictureIDispatch(Tree_Fields, row, IconField)
 
                 fieldmap = classData.GetFieldMapping(newEntry)
-                Tree_Fields.ItemDataTag(row) = CInt(Not (classfield.VerificationMode = CscVerificationMode.CscNone Or classfield.VerificationMode = -1))
+                Tree_Fields.ItemDataTag(row) = CInt(Not (classfield.VerificationMode = CscVerificationMode.CscNone Or classfield.VerificationMode = CscVerificationMode.csVrMethodUnknown))
 
                 If fieldmap Is Nothing Then
-                  If docclassdata.FieldMappings.Count = 0 Then
+                  If docClassFieldMapping.FieldMappings.Count = 0 Then
                     Tree_Fields.CellText(row, 1) = lng.__No_Index_Fields_available__
                   Else
                     Tree_Fields.CellText(row, 1) = lng.__none__
@@ -569,7 +564,7 @@ Partial Public Class frmMain2
                   End If
                 End If
 
-                Tree_Fields.ItemData(row) = 0
+                Tree_Fields.ItemData(row) = FieldType.eftField
 
               End If
             End If

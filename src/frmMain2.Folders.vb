@@ -9,7 +9,6 @@ Imports lng = SyncTool.My.Resources.frmMain2_lng
 
 Partial Public Class frmMain2
     Inherits System.Windows.Forms.Form
-    ' Performs Capture configuration.
 
 #Region "Enums"
 
@@ -39,10 +38,6 @@ Partial Public Class frmMain2
 
 
 #Region " Folder Class stuff "
-
-#Region "Declarations"
-
-#End Region '  Declarations
 
 
     ''' <summary>
@@ -130,18 +125,17 @@ Partial Public Class frmMain2
 
         Dim nRow As Integer = e.index
         Dim currentValue As String = Me.Tree_FCStructure.CellText(e.index, 1)
-        Dim strNewTrimmed As String = strNew
         ' Re-selecting the current class changes nothing, so no mapping or sync flag is touched.
-        If currentValue = strNewTrimmed Then Exit Sub ' no change
+        If currentValue = strNew Then Exit Sub ' no change
 
         'Return error because user pressed OK without changing name.
-        If Len(strNewTrimmed) = 0 Then
+        If Len(strNew) = 0 Then
             e.cancel = True
             Exit Sub
         End If
 
         ' Handle case of user trying to create new folder class by selecting the "no class available message"
-        If strNewTrimmed = lng.__No_Folder_Classes_available__ Then
+        If strNew = lng.__No_Folder_Classes_available__ Then
             ' Choosing the placeholder only updates the display and changes no mapping.
             Me.Tree_FCStructure.CellPicture(e.index, 1) = Nothing
             Me.Tree_FCStructure.CellText(e.index, 1) = strNew
@@ -149,7 +143,7 @@ Partial Public Class frmMain2
         End If
 
         'Check user-defined name length (Capture folder class name).
-        If Len(strNewTrimmed) > 32 Then
+        If Len(strNew) > 32 Then
             MessageBox.Show(lng.Name_too_long, MailroomServerSetup.OemSyncTool.MsgBoxTitle)
             e.cancel = True
             Exit Sub
@@ -161,7 +155,7 @@ Partial Public Class frmMain2
         If Len(currentValue) > 0 AndAlso currentValue <> lng.__none__ Then
             ' The previous class is released before the new one is taken, so it ends up unassigned
             ' even if the new choice is "none".
-            oACFolderMapping = DirectCast(Me.BatchMappingSetup.BatchMapping.FolderMappings.Item(currentValue.ToLower), ACFolderMapping)
+            oACFolderMapping = Me.BatchMappingSetup.BatchMapping.FolderMappings.Item(currentValue.ToLower)
             ' Unassign Capture Folder Class from Cascade Folder Class
             oACFolderMapping.AssignedFolderLevel = -1
         End If
@@ -177,10 +171,10 @@ Partial Public Class frmMain2
         End If
 
         ' Assign Capture Folder class to Cascade Folder class.
-        Me.BatchMappingSetup.BatchMapping.AssignedACFolderClass(nRow) = strNewTrimmed
+        Me.BatchMappingSetup.BatchMapping.AssignedACFolderClass(nRow) = strNew
 
         ' Get mapping object for selected (new) Folder Class.
-        oACFolderMapping = Me.BatchMappingSetup.BatchMapping.FolderMappings.Item(strNewTrimmed.ToLower)
+        oACFolderMapping = Me.BatchMappingSetup.BatchMapping.FolderMappings.Item(strNew.ToLower)
 
         ' Now assign Capture Folder Class to Cascade Folder Class. If this class was already assigned, 
         ' retain level of previously assigned folder level in order to remove its assigned tree node.
@@ -193,9 +187,9 @@ Partial Public Class frmMain2
             Me.Tree_FCStructure.CellText(level, 1) = lng.__none__
         End If
         oACFolderMapping.AssignedFolderLevel = nRow
-        Me.BatchMappingSetup.BatchMapping.AssignedACFolderClass(nRow) = strNewTrimmed
+        Me.BatchMappingSetup.BatchMapping.AssignedACFolderClass(nRow) = strNew
 
-        Dim oFolderClassData As FolderClassData = Me.BatchMappingSetup.GetFolderClassData(strNewTrimmed.ToLower)
+        Dim oFolderClassData As FolderClassData = Me.BatchMappingSetup.GetFolderClassData(strNew.ToLower)
         If oFolderClassData.ExistsInCapture Then
             Me.Tree_FCStructure.CellPicture(e.index, 1) = Me.picFolderClass.Image
         Else
@@ -326,15 +320,15 @@ Partial Public Class frmMain2
         If Me._doPostEdit Then
             ' Get mapping and assigned AC Field.
             Dim oACFolderFieldMapping As ACFolderFieldMapping
-            Dim newDescription As String = Me.Tree_FolderFields.CellText(nRow, 1)
+            Dim assignedFieldName As String = Me.Tree_FolderFields.CellText(nRow, 1)
 
             ' Row 0 of Tree_FC is the batch-field level. Other rows name a folder class in column
             ' 1. Names are lower-cased for the lookups.
             If Me.Tree_FC.ListIndex = 0 Then
-                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.BatchFieldMappings(newDescription.ToLower)
+                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.BatchFieldMappings(assignedFieldName.ToLower)
             Else
-                Dim sType As String = Me.Tree_FC.CellText(Me.Tree_FC.ListIndex, 1)
-                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sType.ToLower).FieldMappings(newDescription.ToLower)
+                Dim sFolderClassName As String = Me.Tree_FC.CellText(Me.Tree_FC.ListIndex, 1)
+                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sFolderClassName.ToLower).FieldMappings(assignedFieldName.ToLower)
             End If
 
             ' If no mapping matches the chosen name, the cell keeps its previous icon.
@@ -387,8 +381,8 @@ Partial Public Class frmMain2
         Else
             ' Working on Folder fields level.
             Me.CreateFolderIndexField(newFieldName, sNewXFolderFieldName, False)
-            Dim sType As String = Tree_FC.CellText(Tree_FC.ListIndex, 1)
-            oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sType.ToLower).FieldMapping(sNewXFolderFieldName)
+            Dim sFolderClassName As String = Tree_FC.CellText(Tree_FC.ListIndex, 1)
+            oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sFolderClassName.ToLower).FieldMapping(sNewXFolderFieldName)
         End If
 
         oACFolderFieldMapping.Verify = CBool(Me.Tree_FolderFields.ItemDataTag(nRow))
@@ -433,8 +427,8 @@ Partial Public Class frmMain2
             Else
                 ' Working on Folder fields level.
                 Me.CreateFolderIndexField(newFieldName, sNewXFolderFieldName, False)
-                Dim sType As String = Me.Tree_FC.CellText(Tree_FC.ListIndex, 1)
-                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sType.ToLower).FieldMapping(sNewXFolderFieldName)
+                Dim sFolderClassName As String = Me.Tree_FC.CellText(Tree_FC.ListIndex, 1)
+                oACFolderFieldMapping = Me.BatchMappingSetup.BatchMapping.GetFolderMappingByFolderClassName(sFolderClassName.ToLower).FieldMapping(sNewXFolderFieldName)
             End If
 
             'update verify flag based on property page checkbox
@@ -615,7 +609,7 @@ Partial Public Class frmMain2
 
 #Region "SyncACObjects"
 
-    Private Sub m_oACBatchMappingSetup_CreateACObjects_DocumentClass(ByVal index As Integer) Handles _batchMappingSetup.CreateCaptureObjectsDocumentClass
+    Private Sub _batchMappingSetup_CreateCaptureObjectsDocumentClass(ByVal index As Integer) Handles _batchMappingSetup.CreateCaptureObjectsDocumentClass
         Me.prgSynch.Value = index
     End Sub
 
@@ -623,15 +617,15 @@ Partial Public Class frmMain2
     ''' Index events set an absolute position within the phase whose Start event last set Maximum,
     ''' so each phase's Start event must come first.
     ''' </summary>
-    Private Sub m_oACBatchMappingSetup_CreateACObjects_FolderClass(ByVal index As Integer) Handles _batchMappingSetup.CreateCaptureObjectsFolderClass
+    Private Sub _batchMappingSetup_CreateCaptureObjectsFolderClass(ByVal index As Integer) Handles _batchMappingSetup.CreateCaptureObjectsFolderClass
         Me.prgSynch.Value = index
     End Sub
 
-    Private Sub m_oACBatchMappingSetup_CreateACObjects_IncrementProgress() Handles _batchMappingSetup.CreateCaptureObjectsIncrementProgress
+    Private Sub _batchMappingSetup_CreateCaptureObjectsIncrementProgress() Handles _batchMappingSetup.CreateCaptureObjectsIncrementProgress
         Me.prgSynch.Value += 1
     End Sub
 
-    Private Sub m_oACBatchMappingSetup_CreateACObjects_StartBatchFields(ByVal nCount As Integer) Handles _batchMappingSetup.CreateCaptureObjectsStartBatchFields
+    Private Sub _batchMappingSetup_CreateCaptureObjectsStartBatchFields(ByVal nCount As Integer) Handles _batchMappingSetup.CreateCaptureObjectsStartBatchFields
         ' Each phase restarts the bar at 0 with its own Maximum. With 5 folder classes, index 3
         ' shows 3 of 5.
         Me.prgSynch.Value = 0
@@ -639,25 +633,25 @@ Partial Public Class frmMain2
         Me.lblSynchStat.Text = lng.Batch_Fields____
     End Sub
 
-    Private Sub m_oACBatchMappingSetup_CreateACObjects_StartDocumentClasses(ByVal nDocClassCount As Integer) Handles _batchMappingSetup.CreateCaptureObjectsStartDocumentClasses
+    Private Sub _batchMappingSetup_CreateCaptureObjectsStartDocumentClasses(ByVal nDocClassCount As Integer) Handles _batchMappingSetup.CreateCaptureObjectsStartDocumentClasses
         Me.prgSynch.Value = 0
         Me.prgSynch.Maximum = nDocClassCount
         Me.lblSynchStat.Text = lng.Document_classes____
     End Sub
 
-    Private Sub m_oACBatchMappingSetup_CreateACObjects_StartFolderClasses(ByVal nCount As Integer) Handles _batchMappingSetup.CreateCaptureObjectsStartFolderClasses
+    Private Sub _batchMappingSetup_CreateCaptureObjectsStartFolderClasses(ByVal nCount As Integer) Handles _batchMappingSetup.CreateCaptureObjectsStartFolderClasses
         Me.prgSynch.Value = 0
         Me.prgSynch.Maximum = nCount
         Me.lblSynchStat.Text = lng.Folder_classes____
     End Sub
 
-    Private Sub m_oACBatchMappingSetup_CreateACObjects_StartFormTypes(ByVal count As Integer) Handles _batchMappingSetup.CreateCaptureObjectsStartFormTypes
+    Private Sub _batchMappingSetup_CreateCaptureObjectsStartFormTypes(ByVal count As Integer) Handles _batchMappingSetup.CreateCaptureObjectsStartFormTypes
         Me.prgSynch.Value = 0
         Me.prgSynch.Maximum = count
         Me.lblSynchStat.Text = lng.Form_types_and_index_fields____
     End Sub
 
-    Private Sub m_oACBatchMappingSetup_LoadingDocumentClasses(ByVal docClassName As String, ByVal index As Integer, ByVal docClassCount As Integer) Handles _batchMappingSetup.LoadingDocumentClasses
+    Private Sub _batchMappingSetup_LoadingDocumentClasses(ByVal docClassName As String, ByVal index As Integer, ByVal docClassCount As Integer) Handles _batchMappingSetup.LoadingDocumentClasses
         _frmProgress.UpdateStatus(String.Format(lng.Loading_document_class, docClassName), index, docClassCount)
     End Sub
 
@@ -666,10 +660,10 @@ Partial Public Class frmMain2
     Private Sub Tree_Classes_ToolTipCell(sender As Object, e As Kofax.Memphis.TreeGrid._IMpsTreeGridEvents_ToolTipCellEvent) Handles Tree_Classes.ToolTipCell
         Select Case e.column
             Case 0 'Classification tree
-                Dim oClass As String = CStr(Me.Tree_Classes.ItemDataString(e.itemIndex))
+                Dim classTag As String = Me.Tree_Classes.ItemDataString(e.itemIndex)
                 ' Only column 0 rows tagged "invalid" get a tooltip; every other cell gets empty
                 ' text.
-                If oClass = "invalid" Then
+                If classTag = "invalid" Then
                     e.text = lng.invalid_classification_Result
                 Else
                     e.text = ""

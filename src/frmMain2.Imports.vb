@@ -1,12 +1,12 @@
-Imports Infragistics.Win.UltraWinTree 'TREEE
-Imports Infragistics.Win.UltraWinStatusBar 'STATUSBAR
+Imports Infragistics.Win.UltraWinTree
+Imports Infragistics.Win.UltraWinStatusBar
 Imports Infragistics.Win.UltraWinToolbars
 Imports Infragistics.Win.UltraWinTabControl
 Imports Infragistics.Win.Misc
 
-Imports SyncTool.frmMain2    'TREE
+Imports SyncTool.frmMain2
 Imports System.Runtime.CompilerServices
-Imports Infragistics.Win.UltraWinProgressBar  'PROGRESS BARis
+Imports Infragistics.Win.UltraWinProgressBar
 
 Partial Public Class frmMain2
     Inherits Form

@@ -9,15 +9,6 @@ Imports Kofax.Capture.Mailroom.Common
 Partial Public Class frmMain2
 	Inherits System.Windows.Forms.Form
 
-	' Helps to display the background label with a soft gradient. 
-
-
-	' Switches PostEdit for field tree grid
-
-	' handles the progress form. 
-
-	' check if initialization has taken place
-
 	Private Sub Tree_Fields_PostEdit(sender As Object, e As Kofax.Memphis.TreeGrid._IMpsTreeGridEvents_PostEditEvent) Handles Tree_Fields.PostEdit
 		' _doPostEdit gates this handler, so edits made while it is False leave the icons as they
 		' are.
@@ -219,18 +210,18 @@ Partial Public Class frmMain2
 		Dim row As Integer = Tree_Fields.ListIndex
 
 		Dim itemType As FieldType = CType(Tree_Fields.ItemData(row), FieldType)
-		Dim columnIndexField As String = Tree_Fields.CellText(row, 0)
+		Dim extractionFieldName As String = Tree_Fields.CellText(row, 0)
 
 		Dim docClass As String = Tree_DC.CellText(Tree_DC.ListIndex)
 
 		Dim oDocClassFieldMapping As ACDocClassFieldMapping = BatchMappingSetup.BatchMapping.GetDocClassFieldMapping(docClass)
 
 		If itemType = FieldType.eftField Then
-			FieldToIndexField(row, columnIndexField, oDocClassFieldMapping)
+			FieldToIndexField(row, extractionFieldName, oDocClassFieldMapping)
 		ElseIf itemType = FieldType.eftTable Then
 			TableToTableDefWithIndexFields(row, oDocClassFieldMapping)
 		ElseIf itemType = FieldType.eftColumn Then
-			TableColumnToIndexField(row, columnIndexField, oDocClassFieldMapping)
+			TableColumnToIndexField(row, extractionFieldName, oDocClassFieldMapping)
 		End If
 
 		UpdateTools(eSteps.esFields)
@@ -335,15 +326,15 @@ Partial Public Class frmMain2
         'Loop through the tree row by row an make the assignmnets for extraction fields and tables
         For row As Integer = 0 To (Tree_Fields.ListCount - 1)
 
-            Dim columnIndexField As String = Tree_Fields.CellText(row, 0)
+            Dim extractionFieldName As String = Tree_Fields.CellText(row, 0)
             'Normal Fields
             If Tree_Fields.ItemData(row) = FieldType.eftField Then
-                If FieldToIndexField(row, columnIndexField, oDocClassFieldMapping) Then
+                If FieldToIndexField(row, extractionFieldName, oDocClassFieldMapping) Then
                     anyAssigned = True
                 End If
                 'Table Columns
             ElseIf Tree_Fields.ItemData(row) = FieldType.eftColumn Then
-                If TableColumnToIndexField(row, columnIndexField, oDocClassFieldMapping) Then
+                If TableColumnToIndexField(row, extractionFieldName, oDocClassFieldMapping) Then
                     anyAssigned = True
                 End If
             End If
@@ -378,15 +369,15 @@ Partial Public Class frmMain2
             'Loop through the tree row by row an make the assignmnets for extraction fields and tables
             For row As Integer = 0 To (Tree_Fields.ListCount - 1)
 
-                Dim columnIndexField As String = Tree_Fields.CellText(row, 0)
+                Dim extractionFieldName As String = Tree_Fields.CellText(row, 0)
                 'Normal Fields
                 If Tree_Fields.ItemData(row) = FieldType.eftField Then
-                    If FieldToIndexField(row, columnIndexField, oDocClassFieldMapping) Then
+                    If FieldToIndexField(row, extractionFieldName, oDocClassFieldMapping) Then
                         anyAssigned = True
                     End If
                     'Table Columns
                 ElseIf Tree_Fields.ItemData(row) = FieldType.eftColumn Then
-                    If TableColumnToIndexField(row, columnIndexField, oDocClassFieldMapping) Then
+                    If TableColumnToIndexField(row, extractionFieldName, oDocClassFieldMapping) Then
                         anyAssigned = True
                     End If
                 End If
@@ -636,15 +627,15 @@ Partial Public Class frmMain2
         ' 0.
         Select Case UltraTabControl1.SelectedTab.Key
             Case "Classes"
-                topic = 3
+                topic = CONTEXT_ID_STEP_CLASSES
             Case "Fields"
-                topic = 4
+                topic = CONTEXT_ID_STEP_FIELDS
             Case "Folder"
-                topic = 6
+                topic = CONTEXT_ID_STEP_FOLDER
             Case "Folder Fields"
-                topic = 7
+                topic = CONTEXT_ID_STEP_FOLDER_FIELDS
             Case "Synchronize"
-                topic = 5
+                topic = CONTEXT_ID_STEP_SYNCHRONIZE
         End Select
 
 

@@ -71,7 +71,7 @@ Partial Public Class frmMain2
 
 	Private Sub InternalLoadProject()
 		Dim loadingDlg As New OpenFileDialog()
-		Dim projectLoaded As Boolean = False
+		Dim recover As Boolean = False
 		Dim errorText = ""
 		With loadingDlg
 			.CheckFileExists = True
@@ -86,16 +86,16 @@ Partial Public Class frmMain2
 				'if something is already loaded then ask for recovery
 				If (BatchMappingSetup.ProjectIsLoaded OrElse BatchMappingSetup.AlreadySynchronized) Then 'MFl#746
 					result = MessageBox.Show(My.Resources.frmMain2_lng.Msg_Question_LoadProject_Recover, MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
-					projectLoaded = (result = DialogResult.Yes)
+					recover = (result = DialogResult.Yes)
 					' Cancel leaves the wizard as it was.
 					If result = DialogResult.Cancel Then Exit Sub
 				End If
 				' Cancel skips loading. If nothing was loaded, result stays Yes from its default,
-				' so the load runs with no prompt and projectLoaded stays False.
+				' so the load runs with no prompt and recover stays False.
 				If result <> DialogResult.Cancel Then
 					' A No to the recover question ends up here and needs a second confirmation,
 					' because loading without recovery cannot be undone.
-					If (Not projectLoaded) And (BatchMappingSetup.ProjectIsLoaded OrElse BatchMappingSetup.AlreadySynchronized) Then 'Mfl#746
+					If (Not recover) And (BatchMappingSetup.ProjectIsLoaded OrElse BatchMappingSetup.AlreadySynchronized) Then 'Mfl#746
 						result = MessageBox.Show(My.Resources.frmMain2_lng.WARNING_LoadingProjectCannotBeUndone, MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.YesNo)
 						'if no not recover
 						If result = Windows.Forms.DialogResult.No Then Exit Sub
@@ -112,7 +112,7 @@ Partial Public Class frmMain2
 					End Try
 					' On a load failure, project is Nothing and still goes to ResetProject; the
 					' error is shown only after the reset.
-					BatchMappingSetup.ResetProject(project, projectLoaded)
+					BatchMappingSetup.ResetProject(project, recover)
 					If Len(errorText) > 0 Then MessageBox.Show(errorText, MailroomServerSetup.OemSyncTool.MsgBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
 				End If
 				If BatchMappingSetup.ProjectIsLoaded Then
@@ -125,9 +125,9 @@ Partial Public Class frmMain2
 					BatchMappingSetup.SyncNeeded = True
 					BatchMappingSetup.RemoveCreatedObjects()
 					UpdateAllData()
-					UpdateTools(frmMain2.eSteps.esClasses)
+					UpdateTools(eSteps.esClasses)
 				Else
-					UpdateTools(frmMain2.eSteps.esClasses)
+					UpdateTools(eSteps.esClasses)
 				End If
 			End If
 		End With
@@ -152,23 +152,23 @@ Partial Public Class frmMain2
 		Dim i As Integer
 		Dim ii As Integer
 		Dim k As Integer
-		Dim extName As String
-		Dim parentName As String
+		Dim formTypeName As String
+		Dim docClassName As String
 		
 		' Level 1 is a single mapping under a document class. Any other level deletes the document
 		' class with all its dependent rows.
 		If Tree_DocClasses.ItemLevel(Tree_DocClasses.ListIndex) = 1 Then
-			extName = Tree_DocClasses.CellText(Tree_DocClasses.ListIndex, 0)
-			parentName = Tree_DocClasses.CellText(Tree_DocClasses.ParentItem(Tree_DocClasses.ListIndex), 0)
-			BatchMappingSetup.GetDocClassData(parentName).RemoveMapping(extName)
+			formTypeName = Tree_DocClasses.CellText(Tree_DocClasses.ListIndex, 0)
+			docClassName = Tree_DocClasses.CellText(Tree_DocClasses.ParentItem(Tree_DocClasses.ListIndex), 0)
+			BatchMappingSetup.GetDocClassData(docClassName).RemoveMapping(formTypeName)
 			Tree_DocClasses.RemoveItem(Tree_DocClasses.ListIndex)
 			
 			' Row 0 of Tree_Classes is never checked.
 			For i = 1 To Tree_Classes.ListCount - 1
-				If Tree_Classes.CellText(i, 1) = extName Then
-					Dim resCic As String = Tree_Classes.CellText(i, 0)
+				If Tree_Classes.CellText(i, 1) = formTypeName Then
+					Dim className As String = Tree_Classes.CellText(i, 0)
 					' Result mappings are keyed by the lower-cased class name.
-					BatchMappingSetup.BatchMapping.ResultMappings.Remove(resCic.ToLower())
+					BatchMappingSetup.BatchMapping.ResultMappings.Remove(className.ToLower())
 					Tree_Classes.CellText(i, 1) = ""
 					Tree_Classes.CellPicture(i, 1) = Nothing
 					If Tree_Classes.ItemDataString(i) = "invalid" Then
@@ -182,8 +182,8 @@ Partial Public Class frmMain2
 				End If
 			Next i
 		Else
-			parentName = Tree_DocClasses.CellText(Tree_DocClasses.ListIndex, 0)
-			BatchMappingSetup.RemoveDocClassData(parentName)
+			docClassName = Tree_DocClasses.CellText(Tree_DocClasses.ListIndex, 0)
+			BatchMappingSetup.RemoveDocClassData(docClassName)
 			' Walks backwards from the last dependent row to the document class row, so RemoveItem
 			' does not shift the rows still to be visited.
 			For ii = Tree_DocClasses.ListIndex + Tree_DocClasses.DependentCount( _
@@ -207,7 +207,7 @@ Partial Public Class frmMain2
 			Next ii
 		End If
 		
-		UpdateTools(frmMain2.eSteps.esClasses)
+		UpdateTools(eSteps.esClasses)
 		BatchMappingSetup.SyncNeeded = True
 		
 		' Passing Nothing refreshes the selection-dependent state after rows were removed.
@@ -215,20 +215,20 @@ Partial Public Class frmMain2
 	End Sub
 	
 	Private Sub AddDocumentClass()
-		Const bSplit As Boolean = False
+		Const existsInCapture As Boolean = False
 		Dim docClassName = GetUniqueDocClassName()
 		'Mail#967
 		
-		Dim docClass As New DocClassData(bSplit, docClassName, BatchMappingSetup)
+		Dim docClass As New DocClassData(existsInCapture, docClassName, BatchMappingSetup)
 		BatchMappingSetup.SyncNeeded = True
 		' The tree row is added before the data object is registered. Both use the same unique
 		' name.
-		Dim newTreeingItem As Integer = Tree_DocClasses.AddItem(docClassName)
-		Tree_DocClasses.ItemPicture(newTreeingItem) = picNewDocClass.Image
+		Dim itemIndex As Integer = Tree_DocClasses.AddItem(docClassName)
+		Tree_DocClasses.ItemPicture(itemIndex) = picNewDocClass.Image
 		' Widens the column so the new name fits.
 		Tree_DocClasses.MakeColumnOptimal(0) 'MFL#263
 		BatchMappingSetup.AddDocClassData(docClass)
-		UpdateTools(frmMain2.eSteps.esClasses)
+		UpdateTools(eSteps.esClasses)
 		
 		
 	End Sub

@@ -3,10 +3,6 @@ Imports Infragistics.Win.UltraWinTabControl
 Partial Public Class frmMain2
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     Private Sub CreateFormType(formTypeName As String, docClassName As String)
         Dim nIndex As Integer
         Dim newFormType As FormTypeData
@@ -117,15 +113,15 @@ Partial Public Class frmMain2
                 End If
 
             Case eSteps.esFields
-                ' Fill_Tree_DocClasses tags doc class rows with ItemData 1. Any value other than 1
+                ' Fill_Tree_DC tags doc class rows with ItemData 1. Any value other than 1
                 ' or 2 leaves the field buttons as they were.
-                If Tree_DC.ItemData(Tree_DC.ListIndex) = 2 Then
+                If Tree_DC.ItemData(Tree_DC.ListIndex) = ACObjectType.ACFolderClass Then
                     btnNewIndexField.Enabled = False
                     btnAllFieldsToIndexFields.Enabled = False
                     btnFieldToIndexField.Enabled = False
                     btnAllFieldsToIndexFieldsAllClasses.Enabled = False
 
-                ElseIf Tree_DC.ItemData(Tree_DC.ListIndex) = 1 Then
+                ElseIf Tree_DC.ItemData(Tree_DC.ListIndex) = ACObjectType.ACDocClass Then
                     If Tree_Fields.ListCount = 0 Then
                         btnAllFieldsToIndexFields.Enabled = False
                         btnFieldToIndexField.Enabled = False
@@ -167,7 +163,7 @@ Partial Public Class frmMain2
         If bSetTab Then
             UltraTabControl1.Tabs("Fields").Selected = True
         Else
-            Fill_Tree_DocClasses()
+            Fill_Tree_DC()
         End If
 
         UpdateTools(eSteps.esFields)
@@ -339,14 +335,14 @@ Partial Public Class frmMain2
 
     Private Sub Fill_Tree_FC()
         Dim i As Integer
-        Dim lngCount As Integer
+        Dim level As Integer
         Dim CurFolder As Kofax.Cascade.Project.CscFolderDef
         Dim folderData As FolderClassData
         Dim fcName As String
         Dim nIndex As Integer
         Dim sngWidth As Single
 
-        lngCount = 0
+        level = 0
 
         CurFolder = BatchMappingSetup.Project.RootFolder
         Tree_FC.Clear()
@@ -356,16 +352,16 @@ Partial Public Class frmMain2
         ' depth. For root -> A -> B, rows get levels 0, 1 and 2.
         Do Until CurFolder Is Nothing
             nIndex = Tree_FC.AddItem(CurFolder.Name)
-            Tree_FC.ItemLevel(nIndex) = lngCount
+            Tree_FC.ItemLevel(nIndex) = level
             Tree_FC.ItemPicture(nIndex) = picFolderClass.Image
 
             ' The root always maps to the batch class. Deeper levels look up their assigned folder
             ' class by depth.
-            If lngCount = 0 Then
+            If level = 0 Then
                 Tree_FC.CellText(nIndex, 1) = My.Resources.frmMain2_lng.__Batch_Class__
                 Tree_FC.CellPicture(nIndex, 1) = picBatch.Image
             Else
-                fcName = BatchMappingSetup.BatchMapping.AssignedACFolderClass(lngCount)
+                fcName = BatchMappingSetup.BatchMapping.AssignedACFolderClass(level)
 
                 folderData = BatchMappingSetup.GetFolderClassData(fcName)
                 ' With no mapping, the text tells the two cases apart: no folder classes exist at
@@ -390,7 +386,7 @@ Partial Public Class frmMain2
             End If
 
             CurFolder = CurFolder.ChildFolder
-            lngCount += 1
+            level += 1
         Loop
 
         ' Select the first row and call the handler directly so the dependent view matches it. The
@@ -410,28 +406,28 @@ Partial Public Class frmMain2
 
     Private Sub Fill_Tree_FCStructure()
         Dim i As Int16
-        Dim lngCount As Integer
+        Dim level As Integer
         Dim CurFolder As Kofax.Cascade.Project.CscFolderDef
         Dim folderData As FolderClassData
         Dim fcName As String
         Dim nIndex As Integer
         Dim sngWidth As Single
 
-        lngCount = 0
+        level = 0
 
         CurFolder = BatchMappingSetup.Project.RootFolder
         Tree_FCStructure.Clear()
 
         Do Until CurFolder Is Nothing
             nIndex = Tree_FCStructure.AddItem(CurFolder.Name)
-            Tree_FCStructure.ItemLevel(nIndex) = lngCount
+            Tree_FCStructure.ItemLevel(nIndex) = level
             Tree_FCStructure.ItemPicture(nIndex) = picFolderClass.Image
 
-            If lngCount = 0 Then
+            If level = 0 Then
                 Tree_FCStructure.CellText(nIndex, 1) = My.Resources.frmMain2_lng.__Batch_Class__
                 Tree_FCStructure.CellPicture(nIndex, 1) = picBatch.Image
             Else
-                fcName = BatchMappingSetup.BatchMapping.AssignedACFolderClass(lngCount)
+                fcName = BatchMappingSetup.BatchMapping.AssignedACFolderClass(level)
 
                 folderData = BatchMappingSetup.GetFolderClassData(fcName)
                 If folderData Is Nothing Then
@@ -452,7 +448,7 @@ Partial Public Class frmMain2
             End If
 
             CurFolder = CurFolder.ChildFolder
-            lngCount += 1
+            level += 1
         Loop
 
         Tree_FCStructure.ListIndex = 0
@@ -470,7 +466,7 @@ Partial Public Class frmMain2
         Tree_FCStructure.HorizontalExtent = sngWidth + 200
     End Sub
 
-    Private Sub Fill_Tree_DocClasses()
+    Private Sub Fill_Tree_DC()
         Dim i As Integer
         Dim classData As DocClassData
         Dim nIndex As Integer
@@ -491,7 +487,7 @@ Partial Public Class frmMain2
             End If
 
             ' Tag 1 marks a doc class row, which UpdateTools checks in the Fields step.
-            Tree_DC.ItemData(nIndex) = 1
+            Tree_DC.ItemData(nIndex) = ACObjectType.ACDocClass
         Next i
 
         ' When no row is selected, column sizing, selection and the caret refresh are all skipped,
