@@ -394,17 +394,15 @@ Public Class ACBatchMappingSetup
     ''' of message comes back.
     ''' </summary>
     Public Function GetPublishErrorForFolderMapping() As String
-        Dim lRetVal As String
+        Dim sRetVal As String
         Dim sMissingFolderLevels As String
 
 
-        lRetVal = ""
+        sRetVal = ""
         sMissingFolderLevels = ""
 
         If m_oACBatchMapping.MaxFolderLevel > 0 Then
-            Dim oFolderClassesCol As List(Of String)
-            oFolderClassesCol = New List(Of String)
-            oFolderClassesCol = m_oACBatchMapping.GetAssignedFolderClasses
+            Dim oFolderClassesCol As List(Of String) = m_oACBatchMapping.GetAssignedFolderClasses
             ' List index i is also the project folder level passed to FolderByLevel. If levels 1
             ' and 3 are unassigned, the names come back as "A, C".
             For i As Integer = 1 To oFolderClassesCol.Count - 1
@@ -417,11 +415,11 @@ Public Class ACBatchMappingSetup
             Next i
 
             If Len(sMissingFolderLevels) > 0 Then
-                lRetVal = String.Format(My.Resources.clsACBatchClass_lng.ProjectFolderNotMapped, m_sCaptureAppTitle, sMissingFolderLevels)
+                sRetVal = String.Format(My.Resources.clsACBatchClass_lng.ProjectFolderNotMapped, m_sCaptureAppTitle, sMissingFolderLevels)
             End If
         End If
 
-        If Len(lRetVal) = 0 Then
+        If Len(sRetVal) = 0 Then
             Dim sMissingFolders As String
             Dim i As Integer
             Dim oFCD As clsFolderClassData
@@ -430,7 +428,7 @@ Public Class ACBatchMappingSetup
             sMissingFolders = ""
             'If any of our folder classes is not mapped, we are going to be asked to delete it, so complain
             For i = 0 To m_oFolderClasses.Count - 1
-                oFCD = CType(m_oFolderClasses.Values(i), clsFolderClassData)
+                oFCD = m_oFolderClasses.Values(i)
                 oFolderClassMapping = oFCD.FolderMapping
                 ' An AssignedFolderLevel of -1 marks a folder class that is not placed on any
                 ' level.
@@ -443,17 +441,17 @@ Public Class ACBatchMappingSetup
             Next
 
             If Len(sMissingFolders) > 0 Then
-                lRetVal = String.Format(My.Resources.clsACBatchClass_lng.ACFolderNotMapped, m_sCaptureAppTitle, sMissingFolders)
+                sRetVal = String.Format(My.Resources.clsACBatchClass_lng.ACFolderNotMapped, m_sCaptureAppTitle, sMissingFolders)
 
                 ' With foldering off there are no levels to map to, so the message also asks for
                 ' foldering to be enabled.
                 If m_oACBatchMapping.MaxFolderLevel = 0 Then
-                    lRetVal &= ControlChars.NewLine & String.Format(My.Resources.clsACBatchClass_lng.EnableFoldering, m_IOEMSyncTool.ProductNameProjectBuilder)
+                    sRetVal &= ControlChars.NewLine & String.Format(My.Resources.clsACBatchClass_lng.EnableFoldering, m_IOEMSyncTool.ProductNameProjectBuilder)
                 End If
             End If
         End If
 
-        Return lRetVal
+        Return sRetVal
     End Function
 
     Public Event NewProjectLoaded()

@@ -13,7 +13,7 @@ Imports Kofax.Capture.BatchDef
 <System.Runtime.InteropServices.ComVisible(False)> _
 Public Class BatchMappingSetup
 
-#Region "big pokes"
+#Region " Fields "
 
     Private WithEvents _batchMapping As ACBatchMapping
     Private _cscProject As CscProject
@@ -54,26 +54,26 @@ Public Class BatchMappingSetup
 
 #Region " Events "
 
-    Private Sub m_oACBatchMapping_ACDocumentClassForSetup(ByVal oDocumentClass As IDocumentClass) Handles _batchMapping.ACDocumentClassForSetup
+    Private Sub _batchMapping_ACDocumentClassForSetup(ByVal oDocumentClass As IDocumentClass) Handles _batchMapping.ACDocumentClassForSetup
         ' The index is the number of classes added so far, so it starts again at 1 when
         ' ResetProject loads the classes anew into empty tables.
-        Dim mnDocClassIndex As Integer
+        Dim docClassIndex As Integer
         Dim newDocClass As DocClassData = New DocClassData(True, oDocumentClass.Name, Me)
         ' Keys are lowercased so lookups ignore case. Add throws ArgumentException if a class
         ' is reported twice or two names differ only by case.
         _docClasses.Add(oDocumentClass.Name.ToLower, newDocClass)
-        mnDocClassIndex = _docClasses.Count
+        docClassIndex = _docClasses.Count
         ' The total is the number of document classes in the capture batch class, not the size
         ' of _docClasses.
-        RaiseEvent LoadingDocumentClasses(oDocumentClass.Name, mnDocClassIndex, BatchClassDocumentClasses.Count)
+        RaiseEvent LoadingDocumentClasses(oDocumentClass.Name, docClassIndex, BatchClassDocumentClasses.Count)
     End Sub
 
-    Private Sub m_oACBatchMapping_ACFolderClassForSetup(ByVal oFolderClass As IFolderClass, ByVal nAssignedLevel As Integer) Handles _batchMapping.ACFolderClassForSetup
+    Private Sub _batchMapping_ACFolderClassForSetup(ByVal oFolderClass As IFolderClass, ByVal nAssignedLevel As Integer) Handles _batchMapping.ACFolderClassForSetup
         Dim data As FolderClassData = New FolderClassData(Me, True, oFolderClass.Name)
         _folderClasses.Add(oFolderClass.Name.ToLower, data)
     End Sub
 
-    Private Sub m_oACBatchMapping_ACFormTypeForSetup(ByVal sDocClassName As String, ByVal oFormType As IFormType) Handles _batchMapping.ACFormTypeForSetup
+    Private Sub _batchMapping_ACFormTypeForSetup(ByVal sDocClassName As String, ByVal oFormType As IFormType) Handles _batchMapping.ACFormTypeForSetup
         ' The indexer throws KeyNotFoundException unless ACDocumentClassForSetup already added
         ' this document class, so form types must be reported after their class.
         Dim dcData As DocClassData = _docClasses(sDocClassName.ToLower)
@@ -82,11 +82,11 @@ Public Class BatchMappingSetup
         dcData.AddFormTypeData(ftData)
     End Sub
 
-    Private Sub m_oACBatchMapping_GetProjectForSync(ByRef oProject As CscProject) Handles _batchMapping.GetProjectForSync
+    Private Sub _batchMapping_GetProjectForSync(ByRef oProject As CscProject) Handles _batchMapping.GetProjectForSync
         oProject = _cscProject
     End Sub
 
-    Private Sub m_oACBatchMapping_SyncNeeded(ByVal bFlag As Boolean) Handles _batchMapping.SyncNeeded
+    Private Sub _batchMapping_SyncNeeded(ByVal bFlag As Boolean) Handles _batchMapping.SyncNeeded
         ' SyncNeeded is also set by ResetProject and AddResultMappingForClass.
         SyncNeeded = bFlag
 
@@ -95,9 +95,7 @@ Public Class BatchMappingSetup
 
 #End Region
 
-#Region " call arounds "
-
-#Region " Sunshine "
+#Region " Private helpers "
 
     Private Sub UpdateFolderInfoFromProject()
         If _cscProject Is Nothing Then Return
@@ -127,7 +125,6 @@ Public Class BatchMappingSetup
     Private Function BatchFieldExistsOverall(ByVal fieldName As String, ByVal batchMappingSetup As BatchMappingSetup) As Boolean
         Return batchMappingSetup.BatchMapping.BatchFieldMappings.ContainsKey(fieldName)
     End Function
-#End Region
 
 #End Region
 
@@ -238,7 +235,7 @@ Public Class BatchMappingSetup
 
 #End Region
 
-#Region " Clever BatchMapping calls "
+#Region " BatchMapping calls "
 
 #Region " Document ClassIndex "
 
@@ -693,22 +690,22 @@ Public Class BatchMappingSetup
         ACBatchMapping.CSSDelimiterVersion = 1
         'Compile a list of things to be created
         'first, create any document classes
-        Dim docClassCount As Integer
+        Dim formTypeCount As Integer
         Dim fieldCount As Integer
 
         Dim docClass As IDocumentClass
 
         RaiseEvent CreateCaptureObjectsStartDocumentClasses(_docClasses.Count)
 
-        docClassCount = 0
+        formTypeCount = 0
         fieldCount = 0
 
-        ' docClassCount sums form types and fieldCount sums document field mappings, which
+        ' formTypeCount sums form types and fieldCount sums document field mappings, which
         ' gives the step count of the next phase. Two classes with 3 and 1 form types and 4
         ' and 2 fields give 10: one IncrementProgress per form type and one per field mapping.
         Dim index As Integer
         For index = 0 To _docClasses.Count - 1
-            docClassCount += _docClasses.Values(index).GetFormTypeDataCount
+            formTypeCount += _docClasses.Values(index).GetFormTypeDataCount
             fieldCount += _batchMapping.GetDocClassFieldMapping(_docClasses.Values(index).Name).FieldMappings.Count
 
             If Not _docClasses.Values(index).ExistsInCapture Then
@@ -742,7 +739,7 @@ Public Class BatchMappingSetup
             Application.DoEvents()
         Next
 
-        RaiseEvent CreateCaptureObjectsStartFormTypes(docClassCount + fieldCount)
+        RaiseEvent CreateCaptureObjectsStartFormTypes(formTypeCount + fieldCount)
 
         Dim iDC As Integer
 
@@ -945,7 +942,7 @@ Public Class BatchMappingSetup
             Application.DoEvents()
         Next
         'if class already exists, then need to fix it up.
-        Dim foldLimit As Integer = (AscentFolderClasses.Count)
+        Dim foldLimit As Integer = AscentFolderClasses.Count
 
         ' This second pass covers every folder class of the batch class, including ones that
         ' already existed. Progress restarts with one step per class plus one per folder field

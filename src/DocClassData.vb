@@ -150,11 +150,9 @@ Public Class DocClassData
       Return ""
     End Try
 
-    Dim nCSSDelimiter213 As String = ACBatchMapping.CSSDelimiter213
-    Dim tmp As String() = tableMappings.Split(New [Char]() {nCSSDelimiter213})
-    For i As Integer = 0 To tmp.GetUpperBound(0)
-      Dim nCSSDelimiter212b As String = ACBatchMapping.CSSDelimiter212
-      Dim parsedValues As String() = tmp(i).Split(New [Char]() {nCSSDelimiter212b})
+    Dim records As String() = tableMappings.Split(New [Char]() {ACBatchMapping.CSSDelimiter213})
+    For i As Integer = 0 To records.GetUpperBound(0)
+      Dim parsedValues As String() = records(i).Split(New [Char]() {ACBatchMapping.CSSDelimiter212})
       If parsedValues(0) = tableName Then
         Return parsedValues(2)
       End If
@@ -172,11 +170,9 @@ Public Class DocClassData
       Return ""
     End Try
 
-    Dim nCSSDelimiter213 As String = ACBatchMapping.CSSDelimiter213
-    Dim tmp As String() = tableMappings.Split(New [Char]() {nCSSDelimiter213})
-    For i As Integer = 0 To tmp.GetUpperBound(0)
-      Dim nCSSDelimiter212b As String = ACBatchMapping.CSSDelimiter212
-      Dim parsedValues As String() = tmp(i).Split(New [Char]() {nCSSDelimiter212b})
+    Dim records As String() = tableMappings.Split(New [Char]() {ACBatchMapping.CSSDelimiter213})
+    For i As Integer = 0 To records.GetUpperBound(0)
+      Dim parsedValues As String() = records(i).Split(New [Char]() {ACBatchMapping.CSSDelimiter212})
       If parsedValues(0) = tableName Then
         Return parsedValues(1)
       End If

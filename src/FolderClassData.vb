@@ -5,10 +5,10 @@ Public Class FolderClassData
   Private ReadOnly _batchMappingSetup As BatchMappingSetup
 
   ''= all public operations and properties ====================================
-  Public Sub New(oBatchMappingSetup As BatchMappingSetup, existsInCapture As Boolean, strName As String)
-    _batchMappingSetup = oBatchMappingSetup
+  Public Sub New(batchMappingSetup As BatchMappingSetup, existsInCapture As Boolean, folderClassName As String)
+    _batchMappingSetup = batchMappingSetup
     Me.ExistsInCapture = existsInCapture
-    _Name = strName
+    _Name = folderClassName
   End Sub
   ''' <summary>
   ''' Walks backwards because RemoveAt shifts later entries. Mappings not in Capture are removed;

@@ -67,13 +67,13 @@ Public Class FormTypeData
   ''' </summary>
   Public ReadOnly Property CustomStorageString() As String
     Get
-      Dim resultMappingsForTable As DiagnosticSortedList(Of String, ACResultMapping) = ResultMappings
+      Dim formTypeMappings As DiagnosticSortedList(Of String, ACResultMapping) = ResultMappings
       Dim mappingString As String = ""
 
-      For index As Integer = 0 To resultMappingsForTable.Count - 1
-        If Len(resultMappingsForTable.Values(index).ExtractionClass) > 0 Then
-          mappingString = mappingString & resultMappingsForTable.Values(index).ExtractionClass
-          If index < resultMappingsForTable.Count - 1 Then
+      For index As Integer = 0 To formTypeMappings.Count - 1
+        If Len(formTypeMappings.Values(index).ExtractionClass) > 0 Then
+          mappingString = mappingString & formTypeMappings.Values(index).ExtractionClass
+          If index < formTypeMappings.Count - 1 Then
             mappingString = mappingString & ACBatchMapping.CSSDelimiter212
           End If
         End If

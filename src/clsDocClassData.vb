@@ -251,20 +251,20 @@ Public Class clsDocClassData
     End Function
 
     Public Function AssignTable(ByVal ExtractionTableName As String, ByVal ACTableDefName As String) As ACFieldMapping
-        Dim m_oACFieldMapping As ACFieldMapping
+        Dim oACFieldMapping As ACFieldMapping
         If FieldMapping.FieldMappings.ContainsKey(ACTableDefName.ToLower) Then
-            m_oACFieldMapping = FieldMapping.FieldMappings.Item(ACTableDefName.ToLower)
-            m_oACFieldMapping.XDocFieldName = ExtractionTableName
-            m_oACFieldMapping.IsTable = True
+            oACFieldMapping = FieldMapping.FieldMappings.Item(ACTableDefName.ToLower)
+            oACFieldMapping.XDocFieldName = ExtractionTableName
+            oACFieldMapping.IsTable = True
         Else
-            m_oACFieldMapping = New ACFieldMapping
-            m_oACFieldMapping.ACFieldName = ACTableDefName
-            m_oACFieldMapping.XDocFieldName = ExtractionTableName
-            m_oACFieldMapping.IsTable = True
-            FieldMapping.FieldMappings.Add(ACTableDefName.ToLower, m_oACFieldMapping)
+            oACFieldMapping = New ACFieldMapping
+            oACFieldMapping.ACFieldName = ACTableDefName
+            oACFieldMapping.XDocFieldName = ExtractionTableName
+            oACFieldMapping.IsTable = True
+            FieldMapping.FieldMappings.Add(ACTableDefName.ToLower, oACFieldMapping)
 
         End If
-        Return m_oACFieldMapping
+        Return oACFieldMapping
     End Function
 
     ''' <summary>
@@ -284,9 +284,9 @@ Public Class clsDocClassData
     ''' Only the extraction name is cleared, and IsTable stays set.
     ''' </summary>
     Public Sub UnAssignTable(ByVal TableFieldName As String)
-        Dim m_oACFieldMapping As ACFieldMapping
-        m_oACFieldMapping = FieldMapping.FieldMappings.Item(TableFieldName.ToLower)
-        m_oACFieldMapping.XDocFieldName = ""
+        Dim oACFieldMapping As ACFieldMapping
+        oACFieldMapping = FieldMapping.FieldMappings.Item(TableFieldName.ToLower)
+        oACFieldMapping.XDocFieldName = ""
     End Sub
 
     ''' <summary>

@@ -79,15 +79,15 @@ Public Class clsFormTypeData
     ''' </summary>
     Public ReadOnly Property CSS() As String
         Get
-            Dim t1 As String = ""
+            Dim sCSS As String = ""
             Dim clsResultMappings As Kofax.Shared.DiagnosticSortedList(Of String, Kofax.Capture.Mailroom.Common.ACResultMapping) = ResultMappings
             For I As Integer = 0 To clsResultMappings.Count - 1
                 If Len(clsResultMappings.Values(I).ExtractionClass) > 0 Then
-                    t1 &= clsResultMappings.Values(I).ExtractionClass
-                    If I < clsResultMappings.Count - 1 Then t1 &= Kofax.Capture.Mailroom.Common.ACBatchMapping.CSSDelimiter212
+                    sCSS &= clsResultMappings.Values(I).ExtractionClass
+                    If I < clsResultMappings.Count - 1 Then sCSS &= Kofax.Capture.Mailroom.Common.ACBatchMapping.CSSDelimiter212
                 End If
             Next
-            Return t1
+            Return sCSS
         End Get
     End Property
 
