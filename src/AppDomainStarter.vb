@@ -30,10 +30,10 @@ Imports Kofax.OEM
     End Sub
 
     Public Function CreateSyncObject() As Object Implements AxAppDomainStarter.CreateSyncObject
-        Dim strFullAssemblyLocalDir As String = System.Reflection.Assembly.GetExecutingAssembly.Location
+        Dim strAssemblyLocation As String = System.Reflection.Assembly.GetExecutingAssembly.Location
         ' Folder of this assembly without the trailing backslash, for example
         ' "C:\Apps\SyncTool.dll" gives "C:\Apps".
-        Dim strAssemblyLocalDir As String = System.IO.Path.GetDirectoryName(strFullAssemblyLocalDir)
+        Dim strAssemblyLocalDir As String = System.IO.Path.GetDirectoryName(strAssemblyLocation)
 
         Dim ACObj As Object
         Try

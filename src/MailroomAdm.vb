@@ -83,7 +83,7 @@ Public Partial Class MailroomAdm
         On Error Resume Next
         Select Case EventNumber
 
-            Case 1000
+            Case WizardEvents.OnPublish
                 Dim warnings As List(Of String) = New List(Of String)()
                 Kofax.Shared.Culture.InitializeCulture("SOFTWARE\Kofax\Transformation\4.0")
                 If m_oApp.ModuleID = "LCI.Mailroom" Then
@@ -95,7 +95,7 @@ Public Partial Class MailroomAdm
                 AddPublishArgs(warnings, Argument) ' Transformation specific
                 Kofax.Shared.Culture.UninitializeCulture()
 
-            Case 1001
+            Case WizardEvents.GetPublishErrors
                 Dim errors As List(Of String) = New List(Of String)()
                 If m_PublishErrorsGet Then
                     Kofax.Shared.Culture.InitializeCulture("SOFTWARE\Kofax\Transformation\4.0")
@@ -124,7 +124,7 @@ Public Partial Class MailroomAdm
                 ' and clears it again.
                 m_PublishErrorsGet = Not m_PublishErrorsGet
 
-            Case 7
+            Case WizardEvents.OnCancel
                 ' reset any previously archived publish error
                 m_PublishErrorsGet = False
                 Call ClearACBatchMappingSetup()
@@ -153,9 +153,9 @@ Public Partial Class MailroomAdm
                     Dim ExportFolder As String = Argument.ExportFolder
                     Dim ErrorMessage As String = Nothing
 
-                    Dim iSuccess As Boolean = InternalExportProject(ExportFolder, newBatchClass, ErrorMessage)
+                    Dim bSuccess As Boolean = InternalExportProject(ExportFolder, newBatchClass, ErrorMessage)
                     ' A failed project export cancels the batch class export.
-                    If iSuccess = False Then Cancel = -1
+                    If bSuccess = False Then Cancel = -1
                 End If
                 Kofax.Shared.Culture.UninitializeCulture()
 
@@ -355,7 +355,7 @@ Public Partial Class MailroomAdm
             Dim oFieldDef As Kofax.Cascade.Project.CscFieldDef
             For k = 0 To oClass.Fields.Count - 1
                 oFieldDef = oClass.Fields.ItemByIndex(k)
-                If Not oFieldDef.VerificationMode = -1 And Not oFieldDef.VerificationMode = 2 Then
+                If Not oFieldDef.VerificationMode = CscVerificationMode.csVrMethodUnknown And Not oFieldDef.VerificationMode = CscVerificationMode.csVrMethodNone Then
                     Return True
                 End If
 
@@ -370,7 +370,7 @@ Public Partial Class MailroomAdm
             Dim oField As Kofax.Cascade.Project.CscFolderFieldDef
             For i = 0 To oFolder.FolderFields.Count - 1
                 oField = oFolder.FolderFields.ItemByIndex(i)
-                If Not oField.VerificationMode = -1 And Not oField.VerificationMode = 2 Then
+                If Not oField.VerificationMode = CscVerificationMode.csVrMethodUnknown And Not oField.VerificationMode = CscVerificationMode.csVrMethodNone Then
                     Return True
                 End If
             Next
@@ -513,11 +513,11 @@ Public Partial Class MailroomAdm
         Dim iProjectCheckSum As Integer
         Dim bIsUpdateCheck As Boolean
         Dim bCopyProjectOnPublish As Boolean
-        Dim strServerModule As String = ""
+        Dim strErrorText As String = ""
         Dim strProjectName As String
         Dim strPublishedProjectName As String
         Dim strProjectLastSaved As String
-        Dim strCustomerID As String
+        Dim strBatchClassGuid As String
         Dim bErrorOccured As Boolean
 
         Try
@@ -533,9 +533,9 @@ Public Partial Class MailroomAdm
             Exit Sub
         End If
 
-        strCustomerID = ""
+        strBatchClassGuid = ""
         Try
-            strCustomerID = m_oApp.ActiveBatchClass.CustomStorageString("TM.GUID")
+            strBatchClassGuid = m_oApp.ActiveBatchClass.CustomStorageString("TM.GUID")
 
         Catch
             'no need to report it
@@ -544,12 +544,12 @@ Public Partial Class MailroomAdm
 
         ' A missing TM.GUID is caught above and ends here as an empty ID, reported like an empty
         ' one.
-        If Len(strCustomerID) = 0 Then
+        If Len(strBatchClassGuid) = 0 Then
             'Request for Tourmalet L-8
             errors.Add(m_IOEMSyncTool.ProductName & ": " & My.Resources.clsMailroomAdm_lng.ErrorApplicationVersion)
             Exit Sub
         Else
-            If IsBatchClassGuidUnique(m_oApp, strCustomerID) = False Then
+            If IsBatchClassGuidUnique(m_oApp, strBatchClassGuid) = False Then
                 'Duplicate BatchClass GUID
                 errors.Add(m_IOEMSyncTool.ProductName & ": " & My.Resources.clsMailroomAdm_lng.ErrorDuplicateBatchClassGuid)
                 Exit Sub
@@ -624,11 +624,11 @@ Public Partial Class MailroomAdm
             bErrorOccured = True
         End If
 
-        strServerModule = ""
-        If CheckServerModuleQueue(m_oApp.ActiveBatchClass, strServerModule) = False Then
-            If Len(strServerModule) > 0 Then
+        strErrorText = ""
+        If CheckServerModuleQueue(m_oApp.ActiveBatchClass, strErrorText) = False Then
+            If Len(strErrorText) > 0 Then
                 'recognition worker/2nd recognition server check
-                errors.Add(strServerModule)
+                errors.Add(strErrorText)
                 bErrorOccured = True
             End If
         End If
@@ -638,9 +638,9 @@ Public Partial Class MailroomAdm
             ' Both existence and write access of OLPath are checked; the second by creating and
             ' deleting a probe file test.txt.
             If Not Directory.Exists(oACBatchMapping.Project.OLPath) Then
-                strServerModule = String.Format(My.Resources.clsMailroomAdm_lng.ErrorOLPathNotAvailable, _
+                strErrorText = String.Format(My.Resources.clsMailroomAdm_lng.ErrorOLPathNotAvailable, _
                                                 oACBatchMapping.Project.OLPath)
-                errors.Add(strServerModule)
+                errors.Add(strErrorText)
                 bErrorOccured = True
             Else
                 Try
@@ -652,19 +652,19 @@ Public Partial Class MailroomAdm
                 End Try
             End If
 
-            strServerModule = ""
-            If Not CheckModuleQueueForOnlineLearning(m_oApp.ActiveBatchClass, strServerModule) Then
+            strErrorText = ""
+            If Not CheckModuleQueueForOnlineLearning(m_oApp.ActiveBatchClass, strErrorText) Then
                 'online learning
-                errors.Add(strServerModule)
+                errors.Add(strErrorText)
                 bErrorOccured = True
             End If
 
             ' Are all classifiers for OL-CTS based Classification default-trained?
             If (Not bErrorOccured AndAlso _
-                Not CheckClassifiersReadyForClassificationOnlineLearningInServer(oACBatchMapping.Project, strServerModule) _
-                    AndAlso Len(strServerModule) > 0) Then
+                Not CheckClassifiersReadyForClassificationOnlineLearningInServer(oACBatchMapping.Project, strErrorText) _
+                    AndAlso Len(strErrorText) > 0) Then
 
-                errors.Add(strServerModule)
+                errors.Add(strErrorText)
                 bErrorOccured = True
             End If
 
@@ -747,7 +747,7 @@ Public Partial Class MailroomAdm
     ''' </summary>
     Private Function CheckServerModuleQueue(ByVal oACBatchClass As BatchClass, ByRef sErrorText As String) As Boolean
         Dim i As Integer
-        Dim bIsDailyPublish As Boolean
+        Dim bDoExtraction As Boolean
         Dim lstModules As New List(Of String)
 
         For i = 1 To oACBatchClass.AssignedQueues.Count
@@ -785,14 +785,14 @@ Public Partial Class MailroomAdm
         End If
 
         Try
-            bIsDailyPublish = m_oApp.ActiveBatchClass.CustomStorageString("TM.1stServer.DoExtraction").Equals("1")
+            bDoExtraction = m_oApp.ActiveBatchClass.CustomStorageString("TM.1stServer.DoExtraction").Equals("1")
         Catch ex As Exception
             ' A missing key counts as "1", so a batch class without the setting does not require
             ' ServerModule2.
-            bIsDailyPublish = True
+            bDoExtraction = True
         End Try
 
-        If iServer1 > -1 And iServer2 < 0 And bIsDailyPublish = False Then
+        If iServer1 > -1 And iServer2 < 0 And bDoExtraction = False Then
             sErrorText = String.Format(My.Resources.clsMailroomAdm_lng.Error2ndSvrMissing, m_IOEMSyncTool.ServerModule, m_IOEMSyncTool.ServerModule2)
         End If
 
@@ -887,15 +887,15 @@ Public Partial Class MailroomAdm
 #End Region
 
     Private Sub ShowSynchTool(ByRef bCaptureUpdateNeeded As Boolean)
-        Dim fLsRegServer As frmMain2 = Nothing
+        Dim dlgSynchTool As frmMain2 = Nothing
         Try
-            fLsRegServer = New frmMain2()
-            fLsRegServer.ShowDialog()
+            dlgSynchTool = New frmMain2()
+            dlgSynchTool.ShowDialog()
         Catch ex As Exception
             dlgErrorMessage.ShowErrorEx(ex, m_IOEMSyncTool.MsgBoxTitle, "", False)
         Finally
-            If Not fLsRegServer Is Nothing Then
-                fLsRegServer.Dispose()
+            If Not dlgSynchTool Is Nothing Then
+                dlgSynchTool.Dispose()
             End If
         End Try
 

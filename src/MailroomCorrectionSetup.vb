@@ -13,9 +13,9 @@ Imports System.Runtime.InteropServices
     Inherits CaptureSetupUserControl
     Private ReadOnly _oemCorrectionSetup As IOemCorrection
     Public Sub New()
-        Dim buff As String = System.Reflection.Assembly.GetExecutingAssembly().Location
+        Dim assemblyLocation As String = System.Reflection.Assembly.GetExecutingAssembly().Location
         ' Directory of this assembly: everything before the last backslash of its location.
-        Dim InstallPath As String = System.IO.Path.GetDirectoryName(buff)
+        Dim InstallPath As String = System.IO.Path.GetDirectoryName(assemblyLocation)
         Dim oemInfo As New OemInfo()
         Try
             _oemCorrectionSetup = oemInfo.InitCorrectionResources(InstallPath, False)
@@ -35,7 +35,7 @@ Imports System.Runtime.InteropServices
     ''' </summary>
     Public Overrides Sub ActionEvent(ByVal eventNumber As Integer, ByRef argument As Object, ByRef cancel As Integer)
         Select Case eventNumber
-            Case 1000
+            Case WizardEvents.OnPublish
                 Try
                     Call Kofax.Shared.Culture.InitializeCulture(("SOFTWARE\Kofax\Transformation\4.0"))
                 Catch ex As Exception
@@ -50,7 +50,7 @@ Imports System.Runtime.InteropServices
                 End If
                 AddPublishArgs(sErrorList, argument)
 
-            Case 1001
+            Case WizardEvents.GetPublishErrors
                 Dim sErrorList As New List(Of String)
 
                 ' The first 1001 event after a reset only sets the flag and returns without
@@ -75,7 +75,7 @@ Imports System.Runtime.InteropServices
                 End If
 
             ' Clearing the flag makes the next 1001 event skip the check again.
-            Case 7
+            Case WizardEvents.OnCancel
                 PublishErrorsGet = False
 
         End Select
@@ -119,16 +119,16 @@ Imports System.Runtime.InteropServices
         If (indexServerModule > -1) Or (indexServerModule2 > -1) Then
             ' Takes the ServerModule2 position whenever that step exists, and the ServerModule
             ' position otherwise.
-            Dim indexServerModuleMin As Integer = indexServerModule
+            Dim indexServerModuleMax As Integer = indexServerModule
             If indexServerModule2 > -1 Then
-                indexServerModuleMin = indexServerModule2
+                indexServerModuleMax = indexServerModule2
             End If
             ' Skips the scan when the correction step is missing or directly follows; for example,
             ' server at 1 and correction at 4 scans positions 2 and 3.
-            If indexCorrectionModule - indexServerModuleMin > 1 Then
+            If indexCorrectionModule - indexServerModuleMax > 1 Then
                 'check
                 Dim result As Boolean = True
-                For index As Integer = indexServerModuleMin + 1 To indexCorrectionModule - 1
+                For index As Integer = indexServerModuleMax + 1 To indexCorrectionModule - 1
                     ' Document review, validation and the first server step may sit in between;
                     ' every other step is listed, separated by commas.
                     If (queueList(index).ToLower <> _oemCorrectionSetup.DocumentReviewModule.ToLower) And

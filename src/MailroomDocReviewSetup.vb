@@ -65,16 +65,16 @@ Public Class MailroomDocReviewSetup
                         ' Skip error (registry keys where not updated during installation)
                     End Try
 
-                    Dim xpathConnect As String
+                    Dim delimiterVersion As String
                     Try
-                        xpathConnect = AdminApplication.ActiveBatchClass.CustomStorageString("TM.DELVER")
+                        delimiterVersion = AdminApplication.ActiveBatchClass.CustomStorageString("TM.DELVER")
                     Catch ex As Exception
-                        xpathConnect = ""
+                        delimiterVersion = ""
                     End Try
 
                     ' Len returns 0 for both Nothing and "", so a missing, unreadable or empty
                     ' TM.DELVER value all give version 0.
-                    If Len(xpathConnect) = 0 Then
+                    If Len(delimiterVersion) = 0 Then
                         'CSS not exists or cannot be read --> TM Delimiter Version=0
                         ACBatchMapping.CSSDelimiterVersion = 0
                     Else

@@ -126,7 +126,7 @@ Public Class MailroomKtsValidationSetup
                     End If
 
                     ' KTS-18850
-                    AddPublishArgs(CType(oErrors, System.Collections.Generic.List(Of String)), Argument)
+                    AddPublishArgs(oErrors, Argument)
 
                 End If
             ' Runs the checks on every second query only. The flag starts False after Application
@@ -175,11 +175,11 @@ Public Class MailroomKtsValidationSetup
                         End If
                     End If
 
-                    AddPublishArgs(CType(oErrors, System.Collections.Generic.List(Of String)), Argument)
+                    AddPublishArgs(oErrors, Argument)
                 End If
 
                 ' Flips on every query, whether or not checks ran.
-                m_PublishErrorsGet = Not CBool(m_PublishErrorsGet)
+                m_PublishErrorsGet = Not m_PublishErrorsGet
 
             Case ACEvents.EventDone   ' KTS-18850
                 ' Resetting here makes the next save sequence start with a skipped query again.
@@ -199,28 +199,28 @@ Public Class MailroomKtsValidationSetup
     ''' an unloaded project.
     ''' </summary>
     Private Function CheckForExternalExtraction(ByRef sErrorText As String) As Boolean
-        Dim t1 As String = ""
+        Dim sClassNames As String = ""
         Dim oMappingSetup As ACBatchMappingSetup = GetACBatchMappingSetup(m_oApp.ActiveBatchClass)
         If Not oMappingSetup.ProjectIsLoaded Then Return False
         Dim iDefinedExternExtraction As Integer
         For I As Integer = 0 To oMappingSetup.Project.ClassCount - 1
             Dim oCscClass As Kofax.Cascade.Project.CscClass = oMappingSetup.Project.ClassByIndex(I)
             If oCscClass.UseExternalExtraction Then
-                t1 &= oCscClass.Name & ", "
+                sClassNames &= oCscClass.Name & ", "
                 iDefinedExternExtraction += 1
             End If
         Next
 
-        If Len(t1) > 0 Then
+        If Len(sClassNames) > 0 Then
             ' Drops the trailing ", ": "A, B, " becomes "A, B". The count chooses the one-class or
             ' several-class text.
-            t1 = t1.Substring(0, t1.Length - 2)
+            sClassNames = sClassNames.Substring(0, sClassNames.Length - 2)
             If iDefinedExternExtraction = 1 Then
                 'KTS-18983
-                sErrorText = String.Format(My.Resources.clsValidationSetup_lng.WarningExternalExtractionDefinedOneClass, t1, m_IOEMValidationSetup.ProductName)
+                sErrorText = String.Format(My.Resources.clsValidationSetup_lng.WarningExternalExtractionDefinedOneClass, sClassNames, m_IOEMValidationSetup.ProductName)
             Else
                 'KTS-18984
-                sErrorText = String.Format(My.Resources.clsValidationSetup_lng.WarningExternalExtractionDefinedMoreClasses, t1, m_IOEMValidationSetup.ProductName)
+                sErrorText = String.Format(My.Resources.clsValidationSetup_lng.WarningExternalExtractionDefinedMoreClasses, sClassNames, m_IOEMValidationSetup.ProductName)
             End If
             Return True
         End If

@@ -90,7 +90,7 @@ Partial Public Class MailroomServerSetup
         On Error Resume Next
 
         Select Case eventNumber
-            Case 1000
+            Case WizardEvents.OnPublish
                 If AdminApplication.ModuleID = "LCI.Mailroom" Then
                     Dim Warnings As New List(Of String)()
                     ' Localized messages are built between InitializeCulture and
@@ -101,7 +101,7 @@ Partial Public Class MailroomServerSetup
                     Culture.UninitializeCulture()
                 End If
 
-            Case 1001
+            Case WizardEvents.GetPublishErrors
                 ' Add warnings to listbox
                 If PublishErrorsGet Then
                     Culture.InitializeCulture("SOFTWARE\Kofax\Transformation\4.0")
@@ -125,17 +125,17 @@ Partial Public Class MailroomServerSetup
 
                 End If
                 ' The flag flips on every pass, so errors are gathered only on every second
-                ' call of this event. Case 7 resets it to False, which makes the next pass
+                ' call of this event. OnCancel resets it to False, which makes the next pass
                 ' skip and the one after it collect.
                 PublishErrorsGet = Not PublishErrorsGet
 
-            Case 7
+            Case WizardEvents.OnCancel
                 PublishErrorsGet = False
                 ClearBatchMappingSetup()
 
             Case 15
-                Dim autorizedMenuItem As String = CStr(argument)
-                Select Case autorizedMenuItem
+                Dim clickedMenuCaption As String = CStr(argument)
+                Select Case clickedMenuCaption
                     Case _menuName
                         Culture.InitializeCulture("SOFTWARE\Kofax\Transformation\4.0")
                         InternalShowSync()
@@ -151,11 +151,8 @@ Partial Public Class MailroomServerSetup
                 Culture.InitializeCulture("SOFTWARE\Kofax\Transformation\4.0")
                 If AdminApplication.ModuleID = "LCI.Mailroom" Then
                     Dim exportdata As ExportEventArgs = DirectCast(argument, ExportEventArgs)
-                    Dim BatchClass As IBatchClass = exportdata.BatchClass
-                    Dim oFolder As String = exportdata.ExportFolder
                     Dim sErrorMessage As String = Nothing
-                    Dim bResult As Boolean = InternalExportProject(oFolder, BatchClass, sErrorMessage)
-                    If Not bResult Then
+                    If Not InternalExportProject(exportdata.ExportFolder, exportdata.BatchClass, sErrorMessage) Then
                         ' True converts to -1 as an Integer, which is the value passed back in
                         ' cancel.
                         cancel = CType(True, Integer)
@@ -167,9 +164,8 @@ Partial Public Class MailroomServerSetup
                 If AdminApplication.ModuleID = "LCI.Mailroom" Then
                     Culture.InitializeCulture("SOFTWARE\Kofax\Transformation\4.0")
                     Dim importdata As ImportEventArgs = DirectCast(argument, ImportEventArgs)
-                    Dim oBatchClass As IBatchClass = importdata.BatchClass
                     Dim sErrorMessage As String = Nothing
-                    InternalImportProject(importdata.ImportFolder, oBatchClass, sErrorMessage)
+                    InternalImportProject(importdata.ImportFolder, importdata.BatchClass, sErrorMessage)
                     Culture.UninitializeCulture()
                 End If
         End Select
@@ -187,11 +183,9 @@ Partial Public Class MailroomServerSetup
         BatchMappingSetup = New BatchMappingSetup(AdminApplication.ActiveBatchClass)
 
         Dim dlgProperties As New dlgProperties
-        Dim oldCurser As Cursor = Cursor.Current
+        Dim oldCursor As Cursor = Cursor.Current
         Cursor.Current = Cursors.WaitCursor
-        Dim bResult As Boolean = dlgProperties.ShowSyncProperties(BatchMappingSetup, _backend, Nothing)
-
-        If bResult = True Then
+        If dlgProperties.ShowSyncProperties(BatchMappingSetup, _backend, Nothing) Then
             BatchMappingSetup.BatchMapping.SynchronizeProperties()
         End If
         dlgProperties.Dispose()
@@ -202,7 +196,7 @@ Partial Public Class MailroomServerSetup
         ' returns to the console.
         GC.Collect()
         GC.WaitForPendingFinalizers()
-        Cursor.Current = oldCurser
+        Cursor.Current = oldCursor
     End Sub
 
     Private Sub InternalShowSync()
@@ -272,22 +266,22 @@ Partial Public Class MailroomServerSetup
     Private Function IsBatchClassGuidUnique(ByVal adminApp As IAdminApplication, ByVal guidOfActiveBatchClass As String) As Boolean
 
         Dim GuidWithSameValueCounter As Integer
-        Dim THISBatchClass As IBatchClass 'search batchClassGuids
-        Dim CustomStorageKey As String
+        Dim batchClass As IBatchClass 'search batchClassGuids
+        Dim batchClassGuid As String
         If String.IsNullOrEmpty(guidOfActiveBatchClass) Then
             Return False
         Else
             GuidWithSameValueCounter = 0
             ' BatchClasses is indexed from 1.
             For BatchClassIndex As Integer = 1 To adminApp.BatchClasses.Count
-                THISBatchClass = adminApp.BatchClasses.Item(BatchClassIndex)
+                batchClass = adminApp.BatchClasses.Item(BatchClassIndex)
                 Try
-                    CustomStorageKey = THISBatchClass.CustomStorageString("TM.GUID")
+                    batchClassGuid = batchClass.CustomStorageString("TM.GUID")
                 Catch ex As Exception
                     'Ignore. It probably means that the current batch class has an outdated (or no) project format.
                     Continue For
                 End Try
-                If CustomStorageKey = guidOfActiveBatchClass Then
+                If batchClassGuid = guidOfActiveBatchClass Then
                     GuidWithSameValueCounter = GuidWithSameValueCounter + 1
                     If GuidWithSameValueCounter > 1 Then Return False
                 End If
@@ -318,7 +312,7 @@ Partial Public Class MailroomServerSetup
         ' Drops the last four characters, so Invoice.acp becomes Invoice.
         Dim sProjectName As String = fiProFilename.Name.Substring(0, fiProFilename.Name.Length - 4) '  removes .acp
         sProjectName = sProjDirectory & Path.DirectorySeparatorChar & sProjectName  'path+name
-        Dim sProjectFullFile = fiProFilename.Name ' file
+        Dim sProjectFileNameOnly = fiProFilename.Name
 
         ' get a new GUID/Directory
         Dim iCounter As Integer = 1
@@ -361,7 +355,7 @@ Partial Public Class MailroomServerSetup
         End Try
 
         ' save new UNC to export folder into batch class
-        sProjectFilename = sProjectName & Path.DirectorySeparatorChar & sProjectFullFile
+        sProjectFilename = sProjectName & Path.DirectorySeparatorChar & sProjectFileNameOnly
         ' TM.ProjectImported is set only after the copy succeeded.
         oBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(sProjectFilename)
         oBatchClass.CustomStorageString("TM.ProjectImported") = "1"
@@ -428,9 +422,9 @@ Partial Public Class MailroomServerSetup
             Dim oClass As CscClass = oProject.ClassByIndex(nClassIndex)
             Dim nClassFieldsIndex As Integer
             For nClassFieldsIndex = 0 To oClass.Fields.Count - 1
-                Dim oFieldToCheck As CscFieldDef = DirectCast(oClass.Fields, ICscFieldDefs).ItemByIndex(nClassFieldsIndex)
+                Dim oFieldToCheck As CscFieldDef = oClass.Fields.ItemByIndex(nClassFieldsIndex)
                 'ConditionalAlwaysVerified or ManualVerification = NONE
-                If Not (CInt(oFieldToCheck.VerificationMode) = -1) And Not (oFieldToCheck.VerificationMode = CType(2, CscVerificationMode)) Then Return True
+                If Not (oFieldToCheck.VerificationMode = CscVerificationMode.csVrMethodUnknown) And Not (oFieldToCheck.VerificationMode = CscVerificationMode.csVrMethodNone) Then Return True
             Next
         Next
 
@@ -438,12 +432,12 @@ Partial Public Class MailroomServerSetup
         Dim nFolderLevel As Integer
         ' The upper bound is inclusive, so level GetMaxFolderLevel itself is checked.
         For nFolderLevel = 0 To oProject.GetMaxFolderLevel()
-            Dim oFoderToCheck As CscFolderDef = oProject.FolderByLevel(nFolderLevel)
+            Dim oFolderToCheck As CscFolderDef = oProject.FolderByLevel(nFolderLevel)
             Dim nFolderFieldIndex As Integer
-            For nFolderFieldIndex = 0 To oFoderToCheck.FolderFields.Count - 1
-                Dim oFieldToCheck As CscFolderFieldDef = DirectCast(oFoderToCheck.FolderFields, ICscFolderFieldDefs).ItemByIndex(nFolderFieldIndex)
+            For nFolderFieldIndex = 0 To oFolderToCheck.FolderFields.Count - 1
+                Dim oFieldToCheck As CscFolderFieldDef = oFolderToCheck.FolderFields.ItemByIndex(nFolderFieldIndex)
                 'ConditionalAlwaysVerified or ManualVerification = NONE
-                If Not (CInt(oFieldToCheck.VerificationMode) = -1) And Not (oFieldToCheck.VerificationMode = CType(2, CscVerificationMode)) Then Return True
+                If Not (oFieldToCheck.VerificationMode = CscVerificationMode.csVrMethodUnknown) And Not (oFieldToCheck.VerificationMode = CscVerificationMode.csVrMethodNone) Then Return True
             Next
         Next
         Return False
@@ -487,7 +481,7 @@ Partial Public Class MailroomServerSetup
             Dim isKBModuleInQueue As Boolean = IsInModuleQueue(AdminApplication.ActiveBatchClass, OemSyncTool.KBModule)
 
             'Check KBModule
-            If CType(BMS.Project, CscProject).OLEnabled Then
+            If BMS.Project.OLEnabled Then
                 If Not isKBModuleInQueue Then
                     warnings.Add(String.Format(My.Resources.MailroomServerSetup_lng.WarningModuleForOnlineLearningNotInQueue, OemSyncTool.ProductNameProjectBuilder, OemSyncTool.KBModule))
                 End If
@@ -518,7 +512,7 @@ Partial Public Class MailroomServerSetup
             End If
 
             Dim requiredCaptureVersion As Boolean
-            Dim message = Kofax.Mailroom.Common.ConfigurationSetHelper.GetConfigSetLogMessage(Kofax.Capture.Backend.CaptureBackend.Default.Configuration.ActiveConfigurationSet, CType(BMS.Project, CscProject).ActiveConfigurationSet, requiredCaptureVersion)
+            Dim message = Kofax.Mailroom.Common.ConfigurationSetHelper.GetConfigSetLogMessage(Kofax.Capture.Backend.CaptureBackend.Default.Configuration.ActiveConfigurationSet, BMS.Project.ActiveConfigurationSet, requiredCaptureVersion)
             ' The configuration-set message is added only when the helper flags a required
             ' Capture version.
             If requiredCaptureVersion AndAlso Not String.IsNullOrEmpty(message) Then
@@ -531,7 +525,7 @@ Partial Public Class MailroomServerSetup
     Private Sub InternalPublishBatchClassErrors(ByVal errors As List(Of String))
         'Create a project from the settings of the batchClass
         Dim sProjectFileName As String
-        Dim sTimestampOfProjectFileInNum As Long
+        Dim nProjectLastSavedFileTime As Long
         Dim oProject As CscProject
         Dim message As String
 
@@ -541,7 +535,7 @@ Partial Public Class MailroomServerSetup
             sProjectFileName = modXML.DoUTF7Decoding(AdminApplication.ActiveBatchClass.CustomStorageString("TM.ProjectTemp"))
 
             'get time stamp of project when project was last saved
-            sTimestampOfProjectFileInNum = CType(AdminApplication.ActiveBatchClass.CustomStorageString("TM.ProjectLastSaved"), Long)
+            nProjectLastSavedFileTime = CType(AdminApplication.ActiveBatchClass.CustomStorageString("TM.ProjectLastSaved"), Long)
 
         Catch ex As Exception
             errors.Add(OemSyncTool.ProductName & ": " & My.Resources.MailroomServerSetup_lng.ErroNoProject)
@@ -575,32 +569,32 @@ Partial Public Class MailroomServerSetup
             Exit Sub
         End If
 
-        Dim bCheckSumRequired As Boolean = False
+        Dim bSkipCheckSumTest As Boolean = False
         Dim bInCheckSumProblem As Boolean = False
-        Dim nCheckSumInProject As Integer
+        Dim nStoredCheckSum As Integer
         Try
             ' A missing or non-numeric checksum falls back to comparing the project file's
-            ' timestamp. Then bCheckSumRequired is set to True, which skips the checksum test
+            ' timestamp. Then bSkipCheckSumTest is set to True, which skips the checksum test
             ' below.
-            nCheckSumInProject = CType(AdminApplication.ActiveBatchClass.CustomStorageString("TM.ProjectCheckSum"), Integer)
+            nStoredCheckSum = CType(AdminApplication.ActiveBatchClass.CustomStorageString("TM.ProjectCheckSum"), Integer)
         Catch ex As Exception
             bInCheckSumProblem = True
         End Try
 
         If bInCheckSumProblem Then
             'check if project have changed by comparing the timestamp of the project file
-            If ProjectHasChanged(sProjectFileName, sTimestampOfProjectFileInNum) Then
+            If ProjectHasChanged(sProjectFileName, nProjectLastSavedFileTime) Then
                 errors.Add(OemSyncTool.ProductName & ": " & My.Resources.MailroomServerSetup_lng.ErrorProjectChanged)
                 Exit Sub
             End If
-            bCheckSumRequired = True
+            bSkipCheckSumTest = True
         End If
 
-        If Not bCheckSumRequired Then  'do checksum test
+        If Not bSkipCheckSumTest Then  'do checksum test
             Try
                 ' The checksum test allows a drift of 2. For example, stored 1000 against
                 ' project 1002 passes, but 1003 fails with ErrorProjectChanged.
-                If Math.Abs(nCheckSumInProject - BMS.Project.ProjectCheckSum) > 2 Then
+                If Math.Abs(nStoredCheckSum - BMS.Project.ProjectCheckSum) > 2 Then
                     errors.Add(OemSyncTool.ProductName & ": " & My.Resources.MailroomServerSetup_lng.ErrorProjectChanged)
                     Exit Sub
                 End If
@@ -641,7 +635,7 @@ Partial Public Class MailroomServerSetup
             End If
         End If
 
-        oProject = CType(BMS.Project, CscProject)
+        oProject = BMS.Project
         If oProject.OLEnabled Then
             If Not Directory.Exists(BMS.Project.OLPath) Then
                 message = String.Format(My.Resources.MailroomServerSetup_lng.ErrorOLPathNotAvailable, BMS.Project.OLPath)

@@ -91,14 +91,14 @@ Public Class MailroomValidationSetup
                             ' Skip error (registry keys where not updated during installation)
                         End Try
 
-                        Dim xpathConnect As String
+                        Dim delimiterVersion As String
                         Try
-                            xpathConnect = AdminApplication.ActiveBatchClass.CustomStorageString("TM.DELVER")
+                            delimiterVersion = AdminApplication.ActiveBatchClass.CustomStorageString("TM.DELVER")
                         Catch ex As Exception
-                            xpathConnect = ""
+                            delimiterVersion = ""
                         End Try
 
-                        If Len(xpathConnect) = 0 Then
+                        If Len(delimiterVersion) = 0 Then
                             'CSS not exists or cannot be read --> TM Delimiter Version=0
                             ACBatchMapping.CSSDelimiterVersion = 0
                         Else
@@ -252,7 +252,7 @@ Public Class MailroomValidationSetup
         ' validation module. For example, [S2, X, Correction, Validation] reports "X". The last
         ' occurrence of each name is used.
         Dim sQueues As New List(Of String)
-        Dim iCorrectionInd As Integer = -1, iValidationIndex As Integer = -1
+        Dim iServerModule2Index As Integer = -1, iValidationIndex As Integer = -1
 
         For i As Integer = 1 To batchClass.AssignedQueues.Count
             sQueues.Add(batchClass.AssignedQueues.Item(i).Name)
@@ -260,7 +260,7 @@ Public Class MailroomValidationSetup
 
         For i As Integer = 0 To sQueues.Count - 1
             If sQueues.Item(i).ToLower() = _oemValidationSetup.ServerModule2.ToLower() Then
-                iCorrectionInd = i
+                iServerModule2Index = i
             End If
             If sQueues.Item(i).ToLower() = _oemValidationSetup.ValidationModule.ToLower() Then
                 iValidationIndex = i
@@ -271,9 +271,9 @@ Public Class MailroomValidationSetup
         Dim bErr As Boolean = False
         ' With either module missing, or with the validation module not after ServerModule2,
         ' nothing is checked.
-        If iCorrectionInd > -1 And iValidationIndex > -1 Then
-            If iValidationIndex - iCorrectionInd > 1 Then
-                For i As Integer = iCorrectionInd + 1 To iValidationIndex - 1
+        If iServerModule2Index > -1 And iValidationIndex > -1 Then
+            If iValidationIndex - iServerModule2Index > 1 Then
+                For i As Integer = iServerModule2Index + 1 To iValidationIndex - 1
                     If Not sQueues.Item(i).ToUpper() = _oemValidationSetup.CorrectionModule.ToUpper() Then
                         sErr = sErr & sQueues.Item(i) & ","
                         bErr = True

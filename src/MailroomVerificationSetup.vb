@@ -139,10 +139,10 @@ Public Class MailroomVerificationSetup
 
         ' The expected name is the last validation instance, lowercased. For 0 or 1 instances it
         ' is the base name; for 3 it is "<module> 3".
-        Dim etCounts As Integer = project.ValidationInstances
+        Dim validationInstances As Integer = project.ValidationInstances
         Dim sValidationModule As String = _oemValidationSetup.ValidationModule.ToLower()
-        If etCounts > 1 Then
-            sValidationModule = sValidationModule & " " & CStr(etCounts)
+        If validationInstances > 1 Then
+            sValidationModule = sValidationModule & " " & CStr(validationInstances)
         End If
 
         Dim sVerificationModule As String = _oemVerificationSetup.VerificationModule.ToLower()
@@ -168,16 +168,16 @@ Public Class MailroomVerificationSetup
             If verificationModuleIndex - validationIndex > 1 Then
                 ' Whenever this loop runs, it clears the flag, because the difference above
                 ' guarantees at least one iteration.
-                Dim foundEmptyLine As Boolean = True
+                Dim noModulesBetween As Boolean = True
                 For j = validationIndex + 1 To verificationModuleIndex - 1
-                    foundEmptyLine = False
+                    noModulesBetween = False
                     If sWarningModules = String.Empty Then
                         sWarningModules = sQueues(j)
                     Else
                         sWarningModules = sWarningModules & ", " & sQueues(j)
                     End If
                 Next
-                If Not foundEmptyLine Then
+                If Not noModulesBetween Then
                     sWarningText = String.Format(My.Resources.MailroomVerificationSetup_lng.WarningUnexpectedModules, sWarningModules, _oemVerificationSetup.VerificationModule)
                     Return False
                 End If
@@ -217,9 +217,9 @@ Public Class MailroomVerificationSetup
             ' With a project, an exact case-insensitive match of the last instance name is
             ' required. For example, with 2 instances only "<module> 2" counts.
             Dim sLoweredName As String = _oemValidationSetup.ValidationModule.ToLower()
-            Dim etCounts As Integer = project.ValidationInstances
-            If etCounts > 1 Then
-                sLoweredName = sLoweredName & " " & CStr(etCounts)
+            Dim validationInstances As Integer = project.ValidationInstances
+            If validationInstances > 1 Then
+                sLoweredName = sLoweredName & " " & CStr(validationInstances)
             End If
             Dim valModuleIndex As Integer = -1
 

@@ -44,16 +44,14 @@ Module modMain
     End Function
 
     Private Function LoadAssemblyFromTransformationDir(ByVal assemblyFileName As String) As Assembly
-        Dim myCurrentDirectory As String
-        Dim assembly As Assembly
+        Dim assemblyDirectory As String
         Dim executingAssemblyPath As String
 
         executingAssemblyPath = Reflection.Assembly.GetExecutingAssembly().Location
         ' Loads from the folder of this assembly's file, not the process working directory.
-        myCurrentDirectory = executingAssemblyPath.Substring(0, executingAssemblyPath.LastIndexOf("\"c))
+        assemblyDirectory = executingAssemblyPath.Substring(0, executingAssemblyPath.LastIndexOf("\"c))
 
-        assembly = Reflection.Assembly.LoadFrom(myCurrentDirectory & "\" & assemblyFileName)
-        Return assembly
+        Return Reflection.Assembly.LoadFrom(assemblyDirectory & "\" & assemblyFileName)
 
     End Function
 
