@@ -149,8 +149,8 @@ Public Class dlgProperties
             Exit Sub
         End If
         Dim BatchMapping As ACBatchMapping = _batchMappingSetup.BatchMapping
-        txtProjectFile.Text = CType(_batchMappingSetup.Project, ICscProject).FileName
-        txtProjectDescription.Text = CType(_batchMappingSetup.Project, ICscProject).Description
+        txtProjectFile.Text = _batchMappingSetup.Project.FileName
+        txtProjectDescription.Text = _batchMappingSetup.Project.Description
         chkCopyProject.Checked = BatchMapping.CSS_CopyProject
         chkIndexFields.Checked = BatchMapping.CSS_CreateFieldXvalues
         chkIndexFields.Enabled = True
@@ -178,7 +178,7 @@ Public Class dlgProperties
         chkAllowCopy.Enabled = chkAllowBatchEditing.Checked
         ' Auto-foldering can be offered only if the project has foldering enabled. Otherwise it is
         ' unchecked, and SaveChanges then stores False.
-        If CType(_batchMappingSetup.Project, ICscProject).FolderingEnabled Then
+        If _batchMappingSetup.Project.FolderingEnabled Then
             chkAllowAutoFoldering.Enabled = True
             chkAllowAutoFoldering.Checked = BatchMapping.CSS_AllowAutoFoldering
         Else

@@ -118,16 +118,16 @@ Partial Public Class frmSetup
     End Sub
 
     Private Sub frmSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.Text = (CType(MailroomServerSetup.OemSyncTool, Kofax.OEM.IOEM_Base)).ProductName + " Export Connector - " + m_sTitle
+        Me.Text = MailroomServerSetup.OemSyncTool.ProductName + " Export Connector - " + m_sTitle
         Timer1.Start()
     End Sub
 
     Private Sub InternalShowHelp()
         Kofax.Shared.modHelp.ShowWebHelp(ContextID_TabStatistics, _
                                          "SynchronizationTool", _
-                                        Kofax.Mailroom.Common.modMain.GetWebHelpRegistryPath((CType(MailroomServerSetup.OemSyncTool, Kofax.OEM.IOEM_Base)).RegSection), _
+                                        Kofax.Mailroom.Common.modMain.GetWebHelpRegistryPath(MailroomServerSetup.OemSyncTool.RegSection), _
                                          "HelpRootPath", _
-                                        (CType(MailroomServerSetup.OemSyncTool, Kofax.OEM.IOEM_Base)).MsgBoxTitle)
+                                        MailroomServerSetup.OemSyncTool.MsgBoxTitle)
     End Sub
 
     Private Sub btnBrowseStatsDBDir_Click(sender As System.Object, e As System.EventArgs) Handles btnBrowseStatsDBDir.Click

@@ -13,10 +13,6 @@ Namespace My.Resources
         
         Private Shared resourceMan As Global.System.Resources.ResourceManager
         
-        ''' <summary>
-        ''' Left as Nothing, lookups follow the current thread's CurrentUICulture. Once set through
-        ''' Culture, every thread gets that culture.
-        ''' </summary>
         Private Shared resourceCulture As Global.System.Globalization.CultureInfo
         
         <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
@@ -30,11 +26,7 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                ' Created once on first access and then reused. Without a lock, concurrent first
-                ' calls can each create one before the field is set.
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    ' If this base name stops matching the embedded resource name, every property
-                    ' here throws MissingManifestResourceException on first use.
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.MailroomCorrectionSetup_lng", GetType(MailroomCorrectionSetup_lng).Assembly)
                     resourceMan = temp
                 End If
@@ -58,8 +50,6 @@ Namespace My.Resources
         
         Friend Shared ReadOnly Property ErrorNoServers() As String
             Get
-                ' A key found in no resource set of the culture chain makes this property return
-                ' Nothing instead of throwing.
                 Return ResourceManager.GetString("ErrorNoServers", resourceCulture)
             End Get
         End Property
@@ -82,10 +72,6 @@ Namespace My.Resources
             End Get
         End Property
         
-        ''' <summary>
-        ''' WarningUnexpectedModules and ErrorUnexpectedModule are separate entries with separate
-        ''' texts.
-        ''' </summary>
         Friend Shared ReadOnly Property WarningUnexpectedModules() As String
             Get
                 Return ResourceManager.GetString("WarningUnexpectedModules", resourceCulture)

@@ -13,10 +13,6 @@ Namespace My.Resources
         
         Private Shared resourceMan As Global.System.Resources.ResourceManager
         
-        ''' <summary>
-        ''' Stays Nothing until Culture is set, so each lookup follows the calling thread's
-        ''' CurrentUICulture.
-        ''' </summary>
         Private Shared resourceCulture As Global.System.Globalization.CultureInfo
         
         <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
@@ -30,11 +26,7 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                ' Created on first access and then reused. There is no lock, so concurrent first
-                ' calls may each build a manager, and the last assignment is the one kept.
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    ' The base name must equal the manifest name of the embedded resources. If it
-                    ' does not, the first GetString call throws MissingManifestResourceException.
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.MailroomDocReviewSetup_lng", GetType(MailroomDocReviewSetup_lng).Assembly)
                     resourceMan = temp
                 End If
@@ -56,10 +48,6 @@ Namespace My.Resources
             End Set
         End Property
         
-        ''' <summary>
-        ''' This key also exists in MailroomValidationSetup_lng. Each class reads its own resource
-        ''' file, so the two texts are kept separately.
-        ''' </summary>
         Friend Shared ReadOnly Property ErrorNoIntegrationModuleDefined() As String
             Get
                 Return ResourceManager.GetString("ErrorNoIntegrationModuleDefined", resourceCulture)

@@ -13,10 +13,6 @@ Namespace My.Resources
         
         Private Shared resourceMan As Global.System.Resources.ResourceManager
         
-        ''' <summary>
-        ''' This field is Shared by every thread. Setting Culture here changes the language of all
-        ''' later lookups in this class, not only those on the setting thread.
-        ''' </summary>
         Private Shared resourceCulture As Global.System.Globalization.CultureInfo
         
         <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
@@ -30,16 +26,10 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                ' Built lazily on first use and cached. No lock guards this, so simultaneous first
-                ' calls can each create a manager before one is stored.
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    ' The base name "SyncTool.MailroomServerSetup_lng" must match the embedded
-                    ' resource name, or the first lookup throws MissingManifestResourceException.
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.MailroomServerSetup_lng", GetType(MailroomServerSetup_lng).Assembly)
                     resourceMan = temp
                 End If
-                ' Returns the same instance on every later call, so its cache of loaded resource
-                ' sets is kept across lookups.
                 Return resourceMan
             End Get
         End Property
@@ -54,24 +44,18 @@ Namespace My.Resources
                 Return resourceCulture
             End Get
             Set
-                ' Assigning Nothing restores lookup by the current thread's CurrentUICulture.
                 resourceCulture = value
             End Set
         End Property
         
         Friend Shared ReadOnly Property ContentCTSPublishFailed() As String
             Get
-                ' Each getter passes its key straight to GetString. If the key is absent from the
-                ' neutral and every culture-specific resource set, the property returns Nothing
-                ' rather than throwing.
                 Return ResourceManager.GetString("ContentCTSPublishFailed", resourceCulture)
             End Get
         End Property
         
         Friend Shared ReadOnly Property ErroNoProject() As String
             Get
-                ' The key is spelled ErroNoProject. The resource entry must use exactly that
-                ' spelling, since GetString looks entries up by exact, case-sensitive name.
                 Return ResourceManager.GetString("ErroNoProject", resourceCulture)
             End Get
         End Property
@@ -148,10 +132,6 @@ Namespace My.Resources
             End Get
         End Property
         
-        ''' <summary>
-        ''' This key shares its start with ErrorProjectFileNotExistingForExport but is a separate
-        ''' entry, so changing one text leaves the other untouched.
-        ''' </summary>
         Friend Shared ReadOnly Property ErrorProjectFileNotExistingForExport_NotSynchronized() As String
             Get
                 Return ResourceManager.GetString("ErrorProjectFileNotExistingForExport_NotSynchronized", resourceCulture)
@@ -166,8 +146,6 @@ Namespace My.Resources
         
         Friend Shared ReadOnly Property MenuExtendedSynchonizationSettings() As String
             Get
-                ' The key is spelled MenuExtendedSynchonizationSettings, and the resource entry
-                ' must carry that exact spelling for the lookup to succeed.
                 Return ResourceManager.GetString("MenuExtendedSynchonizationSettings", resourceCulture)
             End Get
         End Property

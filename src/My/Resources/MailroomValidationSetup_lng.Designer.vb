@@ -13,10 +13,6 @@ Namespace My.Resources
         
         Private Shared resourceMan As Global.System.Resources.ResourceManager
         
-        ''' <summary>
-        ''' Nothing by default, meaning lookups use the thread's CurrentUICulture. A value set
-        ''' through Culture applies to every thread.
-        ''' </summary>
         Private Shared resourceCulture As Global.System.Globalization.CultureInfo
         
         <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
@@ -30,11 +26,7 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                ' Lazily created and cached in a Shared field. The unlocked check can let two
-                ' first callers each create a manager, and only one of them is kept.
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    ' The base name must match the embedded resource manifest name exactly, or
-                    ' lookups throw MissingManifestResourceException.
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.MailroomValidationSetup_lng", GetType(MailroomValidationSetup_lng).Assembly)
                     resourceMan = temp
                 End If
@@ -58,17 +50,10 @@ Namespace My.Resources
         
         Friend Shared ReadOnly Property ErrorFirstInstanceMustBeAddedToQueue() As String
             Get
-                ' GetString returns Nothing when no resource set in the culture chain holds this
-                ' key.
                 Return ResourceManager.GetString("ErrorFirstInstanceMustBeAddedToQueue", resourceCulture)
             End Get
         End Property
         
-        ''' <summary>
-        ''' ErrorNoIntegrationModuleDefined, ErrorNoProjectLoaded and WarningModuleQueue also exist
-        ''' in MailroomDocReviewSetup_lng. This class reads its own resource file, so the texts can
-        ''' differ between the two.
-        ''' </summary>
         Friend Shared ReadOnly Property ErrorNoIntegrationModuleDefined() As String
             Get
                 Return ResourceManager.GetString("ErrorNoIntegrationModuleDefined", resourceCulture)

@@ -9,15 +9,8 @@ Namespace My.Resources
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Friend Class clsMailroomAdm_lng
         
-        ''' <summary>
-        ''' Created on the first read of ResourceManager and then kept for the life of the process.
-        ''' It is shared by every lookup in this class.
-        ''' </summary>
         Private Shared resourceMan As Global.System.Resources.ResourceManager
         
-        ''' <summary>
-        ''' While this is Nothing, each lookup falls back to the current thread's CurrentUICulture.
-        ''' </summary>
         Private Shared resourceCulture As Global.System.Globalization.CultureInfo
         
         <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
@@ -31,13 +24,7 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                ' No lock is taken. Concurrent first calls may each build a manager, and the last
-                ' assignment is kept. Every such manager reads the same resources, so lookups give
-                ' the same results.
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    ' The base name must match the embedded resource name in this assembly. If
-                    ' they differ, each GetString call below throws
-                    ' MissingManifestResourceException instead of returning text.
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.clsMailroomAdm_lng", GetType(clsMailroomAdm_lng).Assembly)
                     resourceMan = temp
                 End If
@@ -55,17 +42,10 @@ Namespace My.Resources
                 Return resourceCulture
             End Get
             Set
-                ' This applies to every property in this class. Setting it back to Nothing
-                ' restores the thread culture.
                 resourceCulture = value
             End Set
         End Property
         
-        ''' <summary>
-        ''' Each property passes its own resource key, and that key must match the resx entry
-        ''' exactly. GetString returns Nothing when the key is absent from the requested culture and
-        ''' from every fallback culture.
-        ''' </summary>
         Friend Shared ReadOnly Property ContentCTSPublishFailed() As String
             Get
                 Return ResourceManager.GetString("ContentCTSPublishFailed", resourceCulture)
@@ -150,10 +130,6 @@ Namespace My.Resources
             End Get
         End Property
         
-        ''' <summary>
-        ''' This is a separate key from ErrorProjectFileNotExistingForExport, so each message can be
-        ''' translated independently.
-        ''' </summary>
         Friend Shared ReadOnly Property ErrorProjectFileNotExistingForExport_NotSynchronized() As String
             Get
                 Return ResourceManager.GetString("ErrorProjectFileNotExistingForExport_NotSynchronized", resourceCulture)
@@ -166,10 +142,6 @@ Namespace My.Resources
             End Get
         End Property
         
-        ''' <summary>
-        ''' The key is spelled "Synchonization" both here and in the resource lookup. If one
-        ''' spelling is changed without the other, the lookup returns Nothing.
-        ''' </summary>
         Friend Shared ReadOnly Property MenuExtendedSynchonizationSettings() As String
             Get
                 Return ResourceManager.GetString("MenuExtendedSynchonizationSettings", resourceCulture)

@@ -9,15 +9,8 @@ Namespace My.Resources
      Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0")>  _
     Friend Class clsValidationSetup_lng
         
-        ''' <summary>
-        ''' Created on the first read of ResourceManager and then shared by every lookup in this
-        ''' class.
-        ''' </summary>
         Private Shared resourceMan As Global.System.Resources.ResourceManager
         
-        ''' <summary>
-        ''' While this is Nothing, lookups use the current thread's CurrentUICulture.
-        ''' </summary>
         Private Shared resourceCulture As Global.System.Globalization.CultureInfo
         
         <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
@@ -31,11 +24,7 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                ' No lock is taken. Concurrent first calls may each build a manager, and the last
-                ' assignment is kept.
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    ' The base name must match the embedded resource name. If it does not, lookups
-                    ' throw MissingManifestResourceException.
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("SyncTool.clsValidationSetup_lng", GetType(clsValidationSetup_lng).Assembly)
                     resourceMan = temp
                 End If
@@ -53,15 +42,10 @@ Namespace My.Resources
                 Return resourceCulture
             End Get
             Set
-                ' This applies to all properties below. Nothing restores the thread culture.
                 resourceCulture = value
             End Set
         End Property
         
-        ''' <summary>
-        ''' Each key must match its resx entry. GetString returns Nothing when the key exists in
-        ''' neither the requested culture nor any fallback culture.
-        ''' </summary>
         Friend Shared ReadOnly Property ErrorFirstInstanceMustBeAddedToQueue() As String
             Get
                 Return ResourceManager.GetString("ErrorFirstInstanceMustBeAddedToQueue", resourceCulture)
@@ -98,10 +82,6 @@ Namespace My.Resources
             End Get
         End Property
         
-        ''' <summary>
-        ''' This key and WarningExternalExtractionDefinedOneClass are separate resources, so
-        ''' singular and plural wording can be translated independently.
-        ''' </summary>
         Friend Shared ReadOnly Property WarningExternalExtractionDefinedMoreClasses() As String
             Get
                 Return ResourceManager.GetString("WarningExternalExtractionDefinedMoreClasses", resourceCulture)
