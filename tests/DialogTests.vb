@@ -14,7 +14,7 @@ Public Class DialogTests
     End Function
 
     <Fact>
-    Public Sub R1_ExportConnectorSetupStoresTheStatisticsSettingsAndDropsSampleSettings()
+    Public Sub ExportConnectorSetupStoresTheStatisticsSettingsAndDropsSampleSettings()
         Dim data As New ReleaseSetupData()
         data.CustomProperties("NewSamples.Folder") = "/old"
         Dim release = ReleaseSetupOnSynchronizedBatchClass(data)
@@ -41,7 +41,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub R1_AnEmptyFolderIsRefusedAndTheFormStaysOpenForTheCorrection()
+    Public Sub AnEmptyFolderIsRefusedAndTheFormStaysOpenForTheCorrection()
         Dim data As New ReleaseSetupData()
         Dim release = ReleaseSetupOnSynchronizedBatchClass(data)
         Dim folder = NewFolder()
@@ -75,7 +75,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub R1_WithoutSynchronizedProjectTheSetupSaysSoAndCancels()
+    Public Sub WithoutSynchronizedProjectTheSetupSaysSoAndCancels()
         CreateByProgId("SyncTool_NET.MailroomServerSetup").Application = NewApplication("LCI.Mailroom", "Extraction Server")
         Dim release = CreateByProgId("SyncTool.ReleaseSetup")
         release.SetupData = New ReleaseSetupData()
@@ -88,7 +88,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub D2_FormTypeSelectionReturnsTheChosenFormType()
+    Public Sub FormTypeSelectionReturnsTheChosenFormType()
         Dim chosen As String = Nothing
 
         WhileOpen(Of frmSelectFormType)(Sub() chosen = New frmSelectFormType().Start("FT_Invoice;FT_Letter", Nothing),
@@ -101,7 +101,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub D3_ProgressFillsItsTemplateAndFollowsTheStatus()
+    Public Sub ProgressFillsItsTemplateAndFollowsTheStatus()
         Using progress As New frmProgress()
             progress.Init("Document Extraction", "Synchronization Tool")
             progress.UpdateStatus("Loading class Invoice", 3, 7)

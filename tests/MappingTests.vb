@@ -4,7 +4,7 @@ Imports SyncTool
 Public Class MappingTests
 
     <Fact>
-    Public Sub W24_SynchronizedBatchClassOpensAgainWithItsMapping()
+    Public Sub SynchronizedBatchClassOpensAgainWithItsMapping()
         NewServer()
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
         Dim fieldType = app.CreateFieldType("ExtractionFieldType")

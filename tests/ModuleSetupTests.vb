@@ -1,7 +1,7 @@
 Public Class ModuleSetupTests
 
     <Fact>
-    Public Sub M1_SecondValidationInstanceReportsMissingFirstInstance()
+    Public Sub SecondValidationInstanceReportsMissingFirstInstance()
         Dim setup = CreateByProgId("SyncTool_NET.MailroomValidationSetup")
         setup.Application = NewApplication("LCI.Validation2", "Scan", "Extraction Server", "Extraction Validation 2")
 
@@ -13,7 +13,7 @@ Public Class ModuleSetupTests
     End Sub
 
     <Fact>
-    Public Sub M2_VerificationNeedsValidationInTheQueue()
+    Public Sub VerificationNeedsValidationInTheQueue()
         Dim setup = CreateByProgId("SyncTool_NET.MailroomVerificationSetup")
         setup.Application = NewApplication("LCI.Verification", "Scan", "Extraction Server", "Extraction Verification")
 
@@ -23,7 +23,7 @@ Public Class ModuleSetupTests
     End Sub
 
     <Fact>
-    Public Sub M1_InstancesOutOfOrderAreReportedOnceWithoutProject()
+    Public Sub InstancesOutOfOrderAreReportedOnceWithoutProject()
         Dim setup = CreateByProgId("SyncTool_NET.MailroomValidationSetup")
         setup.Application = NewApplication("LCI.Validation", "Extraction Server", "Extraction Validation 3", "Extraction Validation")
 
@@ -35,7 +35,7 @@ Public Class ModuleSetupTests
     End Sub
 
     <Fact>
-    Public Sub M2_AfterCancelVerificationSeesTheProjectSynchronizedMeanwhile()
+    Public Sub AfterCancelVerificationSeesTheProjectSynchronizedMeanwhile()
         Dim app = NewApplication("LCI.Verification", "Extraction Server", "Extraction Validation", "Scan", "Extraction Verification")
         Dim setup = CreateByProgId("SyncTool_NET.MailroomVerificationSetup")
         setup.Application = app
@@ -48,7 +48,7 @@ Public Class ModuleSetupTests
     End Sub
 
     <Fact>
-    Public Sub M3_CorrectionAfterValidationIsAllowedAsWarningButIsAPublishError()
+    Public Sub CorrectionAfterValidationIsAllowedAsWarningButIsAPublishError()
         Dim setup = CreateByProgId("SyncTool_NET.MailroomCorrectionSetup")
         setup.Application = NewApplication("LCI.Correction", "Extraction Server", "Extraction Validation", "Extraction Correction")
 
@@ -58,7 +58,7 @@ Public Class ModuleSetupTests
     End Sub
 
     <Fact>
-    Public Sub M4_DocumentReviewNeedsTheServerBeforeIt()
+    Public Sub DocumentReviewNeedsTheServerBeforeIt()
         Dim setup = CreateByProgId("SyncTool_NET.MailroomDocReviewSetup")
         setup.Application = NewApplication("LCI.DocReview", "Scan", "Extraction Document Review", "Extraction Server")
 

@@ -10,7 +10,7 @@ Public Class ServerSetupTests
     End Function
 
     <Fact>
-    Public Sub S1_AttachAddsTheTwoBatchClassMenus()
+    Public Sub AttachAddsTheTwoBatchClassMenus()
         Dim app = NewApplication("LCI.Mailroom", "Scan", "Extraction Server")
         AttachServerSetup(app)
 
@@ -19,7 +19,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S4_CancelRestartsTheEverySecondCallRuleOfPublishErrors()
+    Public Sub CancelRestartsTheEverySecondCallRuleOfPublishErrors()
         Dim setup = AttachServerSetup(NewApplication("LCI.Mailroom", "Scan", "Extraction Server"))
 
         Assert.Empty(Send(setup, 1001))
@@ -29,7 +29,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S7_ExportCopiesTheProjectFolderAndRefusesWithoutProject()
+    Public Sub ExportCopiesTheProjectFolderAndRefusesWithoutProject()
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
         Dim setup = AttachServerSetup(app)
         Dim project = CopySampleProject()
@@ -50,7 +50,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S8_ImportCopiesTheProjectIntoTheServerAndPointsTheBatchClassAtIt()
+    Public Sub ImportCopiesTheProjectIntoTheServerAndPointsTheBatchClassAtIt()
         NewServer()
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
         Dim setup = AttachServerSetup(app)
@@ -66,7 +66,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S9_ProjectPathCallbackAnswersTheActiveBatchClassProject()
+    Public Sub ProjectPathCallbackAnswersTheActiveBatchClassProject()
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
         AttachServerSetup(app)
         app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding("/projects/Ünïcode Sample.fpr")
@@ -75,7 +75,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S10_BatchFolderNamesCountUpInTheDatabaseFolder()
+    Public Sub BatchFolderNamesCountUpInTheDatabaseFolder()
         NewServer()
         Dim setup As MailroomServerSetup = AttachServerSetup(NewApplication("LCI.Mailroom", "Extraction Server"))
 
@@ -84,7 +84,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S11_AppDomainStarterHandsOutTheServerSetup()
+    Public Sub AppDomainStarterHandsOutTheServerSetup()
         Dim starter = CreateByProgId("SyncTool.AppDomainStarter")
 
         Assert.IsType(Of MailroomServerSetup)(starter.CreateSyncObject())
@@ -104,7 +104,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S3_PublishCopiesTheProjectIntoTheCustomDataFolderUnderItsFileName()
+    Public Sub PublishCopiesTheProjectIntoTheCustomDataFolderUnderItsFileName()
         NewServer()
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
         Dim setup = AttachServerSetup(app)
@@ -121,7 +121,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S3_PublishErrorsReportAProjectChangedSinceSynchronization()
+    Public Sub PublishErrorsReportAProjectChangedSinceSynchronization()
         NewServer()
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server", "Extraction Server 2")
         Dim setup = AttachServerSetup(app)
@@ -138,7 +138,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S2_PublishWarnsOfFieldsWhoseModulesAreMissing()
+    Public Sub PublishWarnsOfFieldsWhoseModulesAreMissing()
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
         Dim setup = AttachServerSetup(app)
         app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(CopySampleProject())
@@ -150,7 +150,7 @@ Public Class ServerSetupTests
     End Sub
 
     <Fact>
-    Public Sub S6_ExtendedSettingsAreStoredInTheBatchClassOnOK()
+    Public Sub ExtendedSettingsAreStoredInTheBatchClassOnOK()
         Dim app = NewApplication("LCI.Mailroom", "Extraction Server")
         Dim setup = AttachServerSetup(app)
         app.ActiveBatchClass.CustomStorageString("TM.ProjectTemp") = modXML.DoUTF7Encoding(CopySampleProject())

@@ -5,7 +5,7 @@ Imports lng = SyncTool.My.Resources.frmMain2_lng
 Public Class WizardFieldsTests
 
     <Fact>
-    Public Sub W17_TheCellComboMapsAFieldToAnIndexFieldAndNoneUnassignsIt()
+    Public Sub TheCellComboMapsAFieldToAnIndexFieldAndNoneUnassignsIt()
         Dim mapped As New List(Of String)
         OpenWizard(Sub(wizard)
                        ToFields(wizard)
@@ -23,7 +23,7 @@ Public Class WizardFieldsTests
     End Sub
 
     <Fact>
-    Public Sub W19_TheDisplayBoxMakesAMappedFieldTheDisplayField()
+    Public Sub TheDisplayBoxMakesAMappedFieldTheDisplayField()
         Dim shown As String = Nothing
         OpenWizard(Sub(wizard)
                        ToFields(wizard)
@@ -37,7 +37,7 @@ Public Class WizardFieldsTests
     End Sub
 
     <Fact>
-    Public Sub W20_NewFolderClassIsCreatedOnceAndATakenNameRefused()
+    Public Sub NewFolderClassIsCreatedOnceAndATakenNameRefused()
         Dim refused As List(Of String) = Nothing
         Dim count As Integer
         OpenWizard(Sub(wizard)
@@ -54,7 +54,7 @@ Public Class WizardFieldsTests
     End Sub
 
     <Fact>
-    Public Sub W22_W23_TheCombosMapABatchAndAFolderFieldAndATakenFolderFieldNameIsRefused()
+    Public Sub TheCombosMapABatchAndAFolderFieldAndATakenFolderFieldNameIsRefused()
         Dim mapped As New List(Of String)
         Dim refused As List(Of String) = Nothing
         OpenWizard(Sub(wizard)
@@ -75,7 +75,7 @@ Public Class WizardFieldsTests
     End Sub
 
     <Fact>
-    Public Sub W22_TheDisplayBoxOfAnUnmappedFolderFieldDoesNothing()
+    Public Sub TheDisplayBoxOfAnUnmappedFolderFieldDoesNothing()
         Dim shown As String = Nothing
         OpenWizard(Sub(wizard)
                        ToFields(wizard)
@@ -98,7 +98,7 @@ Public Class WizardFieldsTests
     End Sub
 
     <Fact>
-    Public Sub W22_W23_SelectedFieldTakesTheProjectsVerifyFlagAndANewFieldOfItsName()
+    Public Sub SelectedFieldTakesTheProjectsVerifyFlagAndANewFieldOfItsName()
         Dim names As List(Of String) = Nothing
         Dim verify As New List(Of Boolean)
         OpenWizard(Sub(wizard)

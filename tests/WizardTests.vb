@@ -4,7 +4,7 @@ Imports SyncTool
 Public Class WizardTests
 
     <Fact>
-    Public Sub S5_W1_TheMenuOpensTheWizardOnTheProjectAndTheBatchClass()
+    Public Sub TheMenuOpensTheWizardOnTheProjectAndTheBatchClass()
         Dim classes As New List(Of String)
         Dim app = OpenWizard(Sub(wizard)
                        For i = 0 To wizard.Tree_Classes.ListCount - 1
@@ -19,7 +19,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W16_NextLeadsOnOnlyOnceADocumentClassExists()
+    Public Sub NextLeadsOnOnlyOnceADocumentClassExists()
         Dim steps As New List(Of Object)
         OpenWizard(Sub(wizard)
                        steps.Add(wizard.btnNext.Enabled)
@@ -36,7 +36,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W15_ClosingWithoutSynchronizingDropsWhatWasCreated()
+    Public Sub ClosingWithoutSynchronizingDropsWhatWasCreated()
         Dim setup As BatchMappingSetup = Nothing
         Dim app = OpenWizard(Sub(wizard)
                        CreateDocumentClassFor(wizard, "Letter")
@@ -51,7 +51,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W15_AfterAFailedSynchronizationClosingStillAsksAndDropsWhatWasCreated()
+    Public Sub AfterAFailedSynchronizationClosingStillAsksAndDropsWhatWasCreated()
         Dim failure As List(Of String) = Nothing
         Dim question As List(Of String) = Nothing
         Dim setup As BatchMappingSetup = Nothing
@@ -71,7 +71,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W5_ASelectedSubclassOfAClassThatBringsItsSubclassesIsCreatedOnce()
+    Public Sub ASelectedSubclassOfAClassThatBringsItsSubclassesIsCreatedOnce()
         Dim names As New List(Of String)
         OpenWizard(Sub(wizard)
                        ClickRow(wizard.Tree_Classes, wizard.Tree_Classes.FindStringExact(0, 0, "Invoice"))
@@ -89,7 +89,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W5_W18_W21_W24_SynchronizeCreatesTheMappedClassesFieldsAndFolders()
+    Public Sub SynchronizeCreatesTheMappedClassesFieldsAndFolders()
         Dim app = OpenWizard(Sub(wizard)
                        CreateDocumentClassFor(wizard, "Letter")
                        wizard.btnNext.PerformClick()
@@ -109,7 +109,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W6_W10_AddedDocumentClassCanBeDeletedAgain()
+    Public Sub AddedDocumentClassCanBeDeletedAgain()
         Dim counts As New List(Of Integer)
         OpenWizard(Sub(wizard)
                        ClickTool(wizard, "Batch Class ...")
@@ -125,7 +125,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W12_PropertiesFromTheWizardWaitForTheSynchronization()
+    Public Sub PropertiesFromTheWizardWaitForTheSynchronization()
         Dim copyProject As Boolean
         Dim app = OpenWizard(Sub(wizard)
                        WhileOpen(Of dlgProperties)(Sub() ClickTool(wizard, "Properties"),
@@ -143,7 +143,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W14_AboutShowsTheModule()
+    Public Sub AboutShowsTheModule()
         Dim about As List(Of String) = Nothing
         OpenWizard(Sub(wizard)
                        about = AnswerNext("OK")
@@ -156,7 +156,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W4_UnassignFormTypeDropsTheClassMapping()
+    Public Sub UnassignFormTypeDropsTheClassMapping()
         Dim letter As FormTypeData = Nothing
         Dim shown As String = Nothing
         OpenWizard(Sub(wizard)
@@ -173,7 +173,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W2_LoadProjectAsksFirstAndCancelLeavesTheWizardAsItWas()
+    Public Sub LoadProjectAsksFirstAndCancelLeavesTheWizardAsItWas()
         Dim other = CopySampleProject()
         Dim question As List(Of String) = Nothing
         Dim afterCancel As New List(Of Object)
@@ -200,7 +200,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W3_W8_AnUnassignedFormTypeIsOfferedWhenClassesAreAssignedToItsDocumentClass()
+    Public Sub AnUnassignedFormTypeIsOfferedWhenClassesAreAssignedToItsDocumentClass()
         Dim unassigned As Integer = -1
         Dim shown As String = Nothing
         OpenWizard(Sub(wizard)
@@ -224,7 +224,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W7_NewFormTypeIsMadeForTheSelectedClassInTheDocumentClass()
+    Public Sub NewFormTypeIsMadeForTheSelectedClassInTheDocumentClass()
         Dim assigned As Boolean
         OpenWizard(Sub(wizard)
                        CreateDocumentClassFor(wizard, "Letter")
@@ -239,7 +239,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W9_RenamedNewDocumentClassAndFormTypeKeepTheirClassesAndFields()
+    Public Sub RenamedNewDocumentClassAndFormTypeKeepTheirClassesAndFields()
         Dim kept As New List(Of Object)
         OpenWizard(Sub(wizard)
                        CreateDocumentClassFor(wizard, "Letter")
@@ -258,7 +258,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W9_RenameRefusesAnEmptyNameAndANameThatDiffersOnlyInCase()
+    Public Sub RenameRefusesAnEmptyNameAndANameThatDiffersOnlyInCase()
         Dim empty As List(Of String) = Nothing
         Dim duplicate As List(Of String) = Nothing
         Dim names As New List(Of String)
@@ -280,7 +280,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W11_ExpandAllFromTheProjectMenuOpensEveryClass()
+    Public Sub ExpandAllFromTheProjectMenuOpensEveryClass()
         Dim expanded As Boolean
         OpenWizard(Sub(wizard)
                        Dim invoice = wizard.Tree_Classes.FindStringExact(0, 0, "Invoice")
@@ -296,7 +296,7 @@ Public Class WizardTests
     End Sub
 
     <Fact>
-    Public Sub W13_HelpShowsTheTopicOfTheStep()
+    Public Sub HelpShowsTheTopicOfTheStep()
         Dim topics As New List(Of String)
         OpenWizard(Sub(wizard)
                        CreateDocumentClassFor(wizard, "Letter")
