@@ -90,14 +90,6 @@ Namespace Kofax.Cascade.Project
         ReadOnly Property TableModelName As String
     End Interface
 
-    Public Interface ICscFieldDefs
-        Function ItemByIndex(index As Integer) As CscFieldDef
-    End Interface
-
-    Public Interface ICscFolderFieldDefs
-        Function ItemByIndex(index As Integer) As CscFolderFieldDef
-    End Interface
-
     Public Class CscProject
         Implements ICscProject
 
@@ -349,7 +341,6 @@ Namespace Kofax.Cascade.Project
     End Class
 
     Public Class CscFieldDefs
-        Implements ICscFieldDefs
         Friend ReadOnly Items As New List(Of CscFieldDef)
         Public ReadOnly Property Count As Integer
             Get
@@ -361,7 +352,7 @@ Namespace Kofax.Cascade.Project
                 Return Items(index)
             End Get
         End Property
-        Public Function ItemByIndex(index As Integer) As CscFieldDef Implements ICscFieldDefs.ItemByIndex
+        Public Function ItemByIndex(index As Integer) As CscFieldDef
             Return Items(index)
         End Function
         Public Function ItemExists(name As String) As Boolean
@@ -403,7 +394,7 @@ Namespace Kofax.Cascade.Project
     End Class
 
     Public Class CscFolderFieldDefs
-        Implements ICscFolderFieldDefs, IEnumerable(Of CscFolderFieldDef)
+        Implements IEnumerable(Of CscFolderFieldDef)
         Friend ReadOnly Items As New List(Of CscFolderFieldDef)
         Public ReadOnly Property Count As Integer
             Get
@@ -415,7 +406,7 @@ Namespace Kofax.Cascade.Project
                 Return Items(index)
             End Get
         End Property
-        Public Function ItemByIndex(index As Integer) As CscFolderFieldDef Implements ICscFolderFieldDefs.ItemByIndex
+        Public Function ItemByIndex(index As Integer) As CscFolderFieldDef
             Return Items(index)
         End Function
         Public Function GetEnumerator() As IEnumerator(Of CscFolderFieldDef) Implements IEnumerable(Of CscFolderFieldDef).GetEnumerator

@@ -2,14 +2,10 @@
 ' The module names are the queue names of the sample batch class in stubs/sample/.
 Namespace Kofax.OEM
 
-    Public Interface IOEM_Base
+    Public Interface IOemSyncTool
         ReadOnly Property ProductName As String
         ReadOnly Property RegSection As String
         ReadOnly Property MsgBoxTitle As String
-    End Interface
-
-    Public Interface IOemSyncTool
-        Inherits IOEM_Base
         ReadOnly Property ProductNameProjectBuilder As String
         ReadOnly Property ModuleName As String
         ReadOnly Property ModuleShortcutName As String
@@ -103,9 +99,9 @@ Namespace Kofax.OEM
     Friend Class OemResources
         Implements IOEM_SyncTool, IOEM_Validation, IOEM_Correction, IOEM_DocumentReview, IOEM_Verification
 
-        Public ReadOnly Property ProductName As String = "Document Extraction" Implements IOEM_Base.ProductName, IOemValidation.ProductName, IOemCorrection.ProductName
-        Public ReadOnly Property RegSection As String = "Transformation" Implements IOEM_Base.RegSection
-        Public ReadOnly Property MsgBoxTitle As String = "Document Extraction" Implements IOEM_Base.MsgBoxTitle
+        Public ReadOnly Property ProductName As String = "Document Extraction" Implements IOemSyncTool.ProductName, IOemValidation.ProductName, IOemCorrection.ProductName
+        Public ReadOnly Property RegSection As String = "Transformation" Implements IOemSyncTool.RegSection
+        Public ReadOnly Property MsgBoxTitle As String = "Document Extraction" Implements IOemSyncTool.MsgBoxTitle
         Public ReadOnly Property ProductNameProjectBuilder As String = "Project Builder" Implements IOemSyncTool.ProductNameProjectBuilder
         Public ReadOnly Property ModuleName As String = "Synchronization Tool" Implements IOemSyncTool.ModuleName
         Public ReadOnly Property ModuleShortcutName As String = "SynchronizationTool" Implements IOemSyncTool.ModuleShortcutName
