@@ -60,8 +60,8 @@ Friend Module FormCalls
     End Function
 
     ''' <summary>
-    ''' Chooses the file in the next file dialog the program opens, as the user types its name and
-    ''' clicks Open.
+    ''' Chooses the file in the next file dialog the program opens, as the user types its folder and
+    ''' then its name, clicking Open after each.
     ''' </summary>
     Sub ChooseFile(fileName As String)
         Dim timer As New Timer With {.Interval = 50}
@@ -69,8 +69,11 @@ Friend Module FormCalls
                                    Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm")
                                    If dialog Is Nothing Then Return
                                    timer.Dispose()
-                                   Descendants(dialog).OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = fileName
-                                   Descendants(dialog).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                   ' The file's folder first: the dialog refuses any name while it stands in a folder that is gone.
+                                   For Each name In {IO.Path.GetDirectoryName(fileName), fileName}
+                                       Descendants(dialog).OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = name
+                                       Descendants(dialog).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                   Next
                                End Sub
         timer.Start()
     End Sub
